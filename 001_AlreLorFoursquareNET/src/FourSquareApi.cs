@@ -1,9 +1,6 @@
 using Hammock;
-using Hammock.Authentication.OAuth;
 using System.Web.Script.Serialization;
 using System.IO;
-using Hammock.Retries;
-using Hammock.Web;
 using AlreLor.FoursquareNET.Schema;
 
 namespace AlreLor.FoursquareNET

@@ -334,7 +334,7 @@ Public Class Helpers
 	''' </summary>
 	''' <param name="path">Resource relational path</param>
 	Public Shared Sub CreateSubFolders(path As String)
-		Dim sfString As String() = path.Split(New Char() {"\"c})
+		Dim sfString As String() = path.Split(New Char() {"\"c, IO.Path.DirectorySeparatorChar})
 		Dim folderString As New Text.StringBuilder
 		folderString.Append(sfString(0))
 		For i As Integer = 1 To sfString.Length - 1

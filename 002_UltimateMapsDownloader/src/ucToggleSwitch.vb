@@ -30,5 +30,9 @@ Public Class ucToggleSwitch
 
     Public Event CheckedChanged(sender As Object, e As EventArgs)
 
+    Private Sub ToggleCtrl_Toggled(sender As Object, e As EventArgs) Handles ToggleCtrl.Toggled
+        RaiseEvent CheckedChanged(Me, e)
+    End Sub
+
 
 End Class

@@ -2,6 +2,16 @@ using System.Collections.Generic;
 
 namespace AlreLor.FoursquareNET.Schema
 {
+    /// <summary>
+    /// Status part of every reply: code 200 on success, otherwise the error's type and detail.
+    /// </summary>
+    public class Meta
+    {
+        public int code { get; set; }
+        public string errorType { get; set; }
+        public string errorDetail { get; set; }
+    }
+
     public class NotificationItem
     {
         public int unreadCount { get; set; }

@@ -43,6 +43,15 @@ namespace AlreLor.FoursquareNET.Schema
         public Source source { get; set; }
     }
 
+    public class User
+    {
+        public string id { get; set; }
+        public string firstName { get; set; }
+        public string lastName { get; set; }
+        public string gender { get; set; }
+        public string homeCity { get; set; }
+    }
+
     /// <summary>
     /// One tip as returned by tips/search; venue and user are filled when the reply includes them.
     /// </summary>

@@ -22,6 +22,34 @@ namespace AlreLor.FoursquareNET.Schema
         public int count { get; set; }
     }
 
+    /// <summary>
+    /// Where a venue is; distance (meters) is from the searched point and set only by searches.
+    /// </summary>
+    public class Location
+    {
+        public string address { get; set; }
+        public double lat { get; set; }
+        public double lng { get; set; }
+        public int distance { get; set; }
+        public string postalCode { get; set; }
+        public string city { get; set; }
+        public string country { get; set; }
+    }
+
+    public class Venue
+    {
+        public string id { get; set; }
+        public string name { get; set; }
+        public Contact contact { get; set; }
+        public Location location { get; set; }
+        public List<Category> categories { get; set; }
+        public bool verified { get; set; }
+        public string url { get; set; }
+        public string canonicalUrl { get; set; }
+        public Specials specials { get; set; }
+        public HereNow hereNow { get; set; }
+    }
+
     public class ResponseVenues
     {
         public List<Venue> venues { get; set; }
