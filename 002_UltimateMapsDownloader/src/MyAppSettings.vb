@@ -822,4 +822,38 @@ Public Class MyAppSettings
 
 
 
+#Region "Foursquare"
+    ' Both hold the text that Helpers.QuickEncrypt wrote; UmdProject decrypts them with QuickDecrypt
+    Public Shared Property FoursquareClientID() As String
+        Get
+            Dim key As String = System.Reflection.MethodBase.GetCurrentMethod.Name.Substring(3)
+            Dim myValue As String = GetAppConfig(key, False)
+            If myValue = "" Or myValue Is Nothing Then
+                'Default Value 
+                Return ""
+            Else
+                Return myValue
+            End If
+        End Get
+        Set(ByVal value As String)
+            SetAppConfig(System.Reflection.MethodBase.GetCurrentMethod.Name.Substring(3), value, False)
+        End Set
+    End Property
+    Public Shared Property FoursquareClientSecret() As String
+        Get
+            Dim key As String = System.Reflection.MethodBase.GetCurrentMethod.Name.Substring(3)
+            Dim myValue As String = GetAppConfig(key, False)
+            If myValue = "" Or myValue Is Nothing Then
+                'Default Value 
+                Return ""
+            Else
+                Return myValue
+            End If
+        End Get
+        Set(ByVal value As String)
+            SetAppConfig(System.Reflection.MethodBase.GetCurrentMethod.Name.Substring(3), value, False)
+        End Set
+    End Property
+#End Region
+
 End Class

@@ -18,7 +18,11 @@ namespace Services
             string url = Environment.GetEnvironmentVariable("UMD_SERVICES_URL");
             if (string.IsNullOrEmpty(url)) url = "http://127.0.0.1:8787/";
             var listener = new HttpListener();
-            listener.Prefixes.Add(url);
+            // Mono's HttpListener refuses ("Invalid host") a request for a host no prefix names, and
+            // requests that came through http_proxy name other hosts: so any host on this port is
+            // taken, and only this machine's own clients are served (see Handle).
+            var uri = new Uri(url);
+            listener.Prefixes.Add(uri.Scheme + "://*:" + uri.Port + uri.AbsolutePath);
             listener.Start();
             Console.WriteLine("stubs/Services listening on " + url);
             while (true)
@@ -30,6 +34,7 @@ namespace Services
 
         static void Handle(HttpListenerContext ctx)
         {
+            if (!IPAddress.IsLoopback(ctx.Request.RemoteEndPoint.Address)) { ctx.Response.Abort(); return; }
             try
             {
                 // A request that came through http_proxy names a host other than this one.
