@@ -235,7 +235,12 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
+        Private m_LastText As String = ""
+
+        ''' <summary>Raises TextChanged and EditValueChanged once per new text.</summary>
         Protected Overridable Sub OnInnerTextChanged()
+            If Text = m_LastText Then Return
+            m_LastText = Text
             OnTextChanged(EventArgs.Empty)
             OnEditValueChanged()
         End Sub
@@ -364,7 +369,10 @@ Namespace DevExpress.XtraEditors
         Public Sub New()
             MyBase.New(New RepositoryItemComboBox, New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDown})
             AddHandler Properties.Items.Changed, AddressOf Items_Changed
-            AddHandler Box.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
+            AddHandler Box.SelectedIndexChanged, Sub(s, e)
+                                                     OnInnerTextChanged()
+                                                     RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
+                                                 End Sub
         End Sub
 
         Public Shadows ReadOnly Property Properties As RepositoryItemComboBox

@@ -93,7 +93,7 @@ Namespace DevExpress.XtraWaitForm
 
         Private ReadOnly m_Caption As New Label With {.AutoSize = False, .Dock = DockStyle.Top, .Height = 22, .Text = "Please Wait"}
         Private ReadOnly m_Description As New Label With {.AutoSize = False, .Dock = DockStyle.Top, .Height = 18, .Text = "Loading ..."}
-        Private ReadOnly m_Bar As New ProgressBar With {.Dock = DockStyle.Top, .Height = 16, .Style = ProgressBarStyle.Marquee}
+        Private ReadOnly m_Bar As New MarqueeBar With {.Dock = DockStyle.Top, .Height = 16, .Running = True}
 
         Public Sub New()
             Controls.Add(m_Bar)
@@ -123,6 +123,11 @@ Namespace DevExpress.XtraWaitForm
                 m_Description.Text = value
             End Set
         End Property
+
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            m_Bar.Running = Visible
+            MyBase.OnVisibleChanged(e)
+        End Sub
 
         Protected Overrides Sub OnCreateControl()
             Appearance.ApplyTo(Me)

@@ -163,28 +163,16 @@ Namespace DevExpress.XtraEditors.Repository
             End Set
         End Property
 
-        Public Property MarqueeAnimationSpeed As Integer = 100
-
-        ''' <summary>A ProgressBar running as marquee while not Stopped.</summary>
+        ''' <summary>A bar whose block slides while not Stopped.</summary>
         Public Overrides Function CreateEditor() As Control
-            Dim bar As New ProgressBar With {.Minimum = 0, .Maximum = 100}
-            Dim apply As Action = Sub()
-                                      If Stopped Then
-                                          bar.Style = ProgressBarStyle.Blocks
-                                          bar.MarqueeAnimationSpeed = 0
-                                          bar.Value = 0
-                                      Else
-                                          bar.Style = ProgressBarStyle.Marquee
-                                          bar.MarqueeAnimationSpeed = MarqueeAnimationSpeed
-                                      End If
-                                  End Sub
+            Dim bar As New MarqueeBar With {.Running = Not Stopped}
             Dim handler As EventHandler = Sub(s, e)
                                               If bar.IsDisposed Then Return
+                                              Dim apply As Action = Sub() bar.Running = Not Stopped
                                               If bar.InvokeRequired Then bar.BeginInvoke(apply) Else apply()
                                           End Sub
             AddHandler PropertiesChanged, handler
             AddHandler bar.Disposed, Sub(s, e) RemoveHandler PropertiesChanged, handler
-            apply()
             Return bar
         End Function
     End Class

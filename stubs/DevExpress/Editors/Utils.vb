@@ -203,6 +203,45 @@ Namespace DevExpress.Utils
         End Class
     End Class
 
+    ''' <summary>An endless "working" bar: a block sliding left to right while Running.</summary>
+    Friend Class MarqueeBar
+        Inherits Control
+
+        Private ReadOnly m_Timer As New Timer With {.Interval = 40}
+        Private m_Pos As Integer
+
+        Public Sub New()
+            DoubleBuffered = True
+            Size = New Size(100, 16)
+            AddHandler m_Timer.Tick, Sub(s, e)
+                                         m_Pos = (m_Pos + 4) Mod Math.Max(1, Width + Width \ 3)
+                                         Invalidate()
+                                     End Sub
+        End Sub
+
+        Public Property Running As Boolean
+            Get
+                Return m_Timer.Enabled
+            End Get
+            Set(ByVal value As Boolean)
+                m_Timer.Enabled = value
+                m_Pos = 0
+                Invalidate()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            e.Graphics.DrawRectangle(SystemPens.ControlDark, 0, 0, Width - 1, Height - 1)
+            If Running Then e.Graphics.FillRectangle(SystemBrushes.Highlight, m_Pos - Width \ 3, 2, Width \ 3, Height - 4)
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then m_Timer.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
 End Namespace
 
 Namespace DevExpress.Utils.Drawing
