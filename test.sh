@@ -8,7 +8,7 @@ if [ -n "$missing" ]; then
 fi
 dotnet build UltimateMapsDownloader.slnx -nologo -v q || exit 1
 . stubs/Services/run.sh
-export MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
+export MONO_ENV_OPTIONS=-O=-deadce MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
 runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 passed=0; failed=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do

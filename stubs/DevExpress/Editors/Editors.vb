@@ -49,14 +49,6 @@ Namespace DevExpress.XtraEditors
             Return MessageBox.Show(owner, text, caption, buttons, icon)
         End Function
 
-        Public Shared Function Show(ByVal text As String, ByVal caption As String,
-                                    ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
-            Return MessageBox.Show(text, caption, buttons, icon)
-        End Function
-
-        Public Shared Function Show(ByVal text As String) As DialogResult
-            Return MessageBox.Show(text)
-        End Function
     End Class
 
     ''' <summary>A Button that puts its image before its text; ToolTip shows on hover.</summary>
@@ -97,6 +89,13 @@ Namespace DevExpress.XtraEditors
 
     Public Class GroupControl
         Inherits GroupBox
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
     End Class
 
     ''' <summary>A Label that sizes itself to its text unless AutoSizeMode is None.</summary>
@@ -109,8 +108,6 @@ Namespace DevExpress.XtraEditors
             AutoSize = True
         End Sub
 
-        Public ReadOnly Property Appearance As New AppearanceObject
-
         Public Property AutoSizeMode As LabelAutoSizeMode
             Get
                 Return m_AutoSizeMode
@@ -120,11 +117,6 @@ Namespace DevExpress.XtraEditors
                 AutoSize = (value <> LabelAutoSizeMode.None)
             End Set
         End Property
-
-        Protected Overrides Sub OnCreateControl()
-            Appearance.ApplyTo(Me)
-            MyBase.OnCreateControl()
-        End Sub
     End Class
 
     ''' <summary>A ProgressBar whose EditValue is the position (a percent here).</summary>
@@ -140,15 +132,6 @@ Namespace DevExpress.XtraEditors
             Set(ByVal v As Object)
                 Dim n As Integer = If(v Is Nothing OrElse IsDBNull(v), Minimum, Convert.ToInt32(v))
                 Value = Math.Max(Minimum, Math.Min(Maximum, n))
-            End Set
-        End Property
-
-        Public Property Position As Integer
-            Get
-                Return Value
-            End Get
-            Set(ByVal v As Integer)
-                EditValue = v
             End Set
         End Property
     End Class
@@ -219,10 +202,10 @@ Namespace DevExpress.XtraEditors
         <Browsable(True)>
         Public Overrides Property Text As String
             Get
-                Return Inner.Text
+                Return If(Inner Is Nothing, "", Inner.Text) ' Nothing while the base constructor runs
             End Get
             Set(ByVal value As String)
-                Inner.Text = If(value, "")
+                If Inner IsNot Nothing Then Inner.Text = If(value, "")
             End Set
         End Property
 
@@ -243,14 +226,6 @@ Namespace DevExpress.XtraEditors
             m_LastText = Text
             OnTextChanged(EventArgs.Empty)
             OnEditValueChanged()
-        End Sub
-
-        Protected Overrides Sub OnPropertiesChanged()
-            Dim box As TextBox = TryCast(Inner, TextBox)
-            If box IsNot Nothing Then
-                box.ReadOnly = Properties.ReadOnly
-                If Properties.MaxLength > 0 Then box.MaxLength = Properties.MaxLength
-            End If
         End Sub
     End Class
 
@@ -323,7 +298,6 @@ Namespace DevExpress.XtraEditors
         End Property
 
         Private Function Limit(ByVal d As Decimal) As Decimal
-            If Properties.MinValue <> Properties.MaxValue Then d = Math.Max(Properties.MinValue, Math.Min(Properties.MaxValue, d))
             If Properties.Mask.EditMask = "d" Then d = Decimal.Round(d)
             Return d
         End Function
@@ -398,15 +372,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property SelectedItem As Object
-            Get
-                Return Box.SelectedItem
-            End Get
-            Set(ByVal value As Object)
-                Box.SelectedItem = value
-            End Set
-        End Property
-
         Private Sub Items_Changed(ByVal sender As Object, ByVal e As EventArgs)
             Dim t As String = Box.Text
             Box.BeginUpdate()
@@ -456,7 +421,7 @@ Namespace DevExpress.XtraEditors
         <Browsable(True)>
         Public Overrides Property Text As String
             Get
-                Return Box.Text
+                Return If(Inner Is Nothing, "", Inner.Text)
             End Get
             Set(ByVal value As String)
             End Set
@@ -569,10 +534,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Sub Toggle()
-            IsOn = Not IsOn
-        End Sub
-
         Private Sub ShowState()
             Box.Text = If(Box.Checked, Properties.OnText, Properties.OffText)
         End Sub
@@ -586,17 +547,10 @@ End Namespace
 
 Namespace DevExpress.XtraEditors.DXErrorProvider
 
-    Public Enum ErrorType
-        [Default]
-        Critical
-        Warning
-        Information
-        None
-    End Enum
-
     ''' <summary>Marks controls with an error icon and text; ClearErrors removes every mark.</summary>
     Public Class DXErrorProvider
         Inherits Component
+        Implements ISupportInitialize
 
         Private ReadOnly m_Provider As New ErrorProvider With {.BlinkStyle = ErrorBlinkStyle.NeverBlink}
         Private ReadOnly m_Errors As New Dictionary(Of Control, String)
@@ -618,10 +572,6 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
         End Property
 
         Public Sub SetError(ByVal control As Control, ByVal errorText As String)
-            SetError(control, errorText, ErrorType.Default)
-        End Sub
-
-        Public Sub SetError(ByVal control As Control, ByVal errorText As String, ByVal errorType As ErrorType)
             If String.IsNullOrEmpty(errorText) Then m_Errors.Remove(control) Else m_Errors(control) = errorText
             m_Provider.SetError(control, If(errorText, ""))
         End Sub
@@ -630,6 +580,12 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
             Dim s As String = Nothing
             Return If(m_Errors.TryGetValue(control, s), s, "")
         End Function
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Public ReadOnly Property HasErrors As Boolean
             Get

@@ -276,13 +276,22 @@ Namespace DevExpress.XtraPrinting
             Return doc
         End Function
 
+        ''' <summary>
+        ''' Shows the page in Windows Forms' PrintPreviewDialog; with no printer installed (where that
+        ''' dialog cannot lay out a page) in a plain window showing the page drawn by RenderPage.
+        ''' </summary>
         Public Sub ShowPreviewDialog(ByVal owner As IWin32Window)
-            Using doc As PrintDocument = CreatePrintDocument(), dlg As New PrintPreviewDialog()
-                dlg.Document = doc
-                dlg.Text = doc.DocumentName
-                dlg.Width = 900
-                dlg.Height = 700
-                dlg.ShowDialog(owner)
+            Using doc As PrintDocument = CreatePrintDocument()
+                If doc.PrinterSettings.IsValid Then
+                    Using dlg As New PrintPreviewDialog With {.Document = doc, .Text = doc.DocumentName, .Width = 900, .Height = 700}
+                        dlg.ShowDialog(owner)
+                    End Using
+                Else
+                    Using page As Bitmap = RenderPage(), dlg As New Form With {.Text = doc.DocumentName & " - Print Preview", .Width = 900, .Height = 700, .StartPosition = FormStartPosition.CenterScreen, .ShowInTaskbar = False}
+                        dlg.Controls.Add(New PictureBox With {.Image = page, .Dock = DockStyle.Fill, .SizeMode = PictureBoxSizeMode.Zoom, .BackColor = Color.Gray})
+                        dlg.ShowDialog(owner)
+                    End Using
+                End If
             End Using
         End Sub
 

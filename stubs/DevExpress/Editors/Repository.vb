@@ -14,10 +14,8 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Property Name As String = ""
         Public Property AutoHeight As Boolean = True
-        Public Property [ReadOnly] As Boolean
         Public Property AllowNullInput As DefaultBoolean = DefaultBoolean.Default
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public Property Tag As Object
 
         ''' <summary>Raised when a setting that a shown editor follows changes.</summary>
         Public Event PropertiesChanged As EventHandler
@@ -31,7 +29,7 @@ Namespace DevExpress.XtraEditors.Repository
         ''' the value it edits is its Text. The control follows later changes of the item.
         ''' </summary>
         Public Overridable Function CreateEditor() As Control
-            Return New TextBox With {.ReadOnly = [ReadOnly]}
+            Return New TextBox
         End Function
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -50,7 +48,6 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItem
         Public ReadOnly Property Mask As New MaskProperties
         Public Property NullText As String = ""
-        Public Property MaxLength As Integer
     End Class
 
     Public Class RepositoryItemButtonEdit
@@ -74,8 +71,6 @@ Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItemSpinEdit
         Inherits RepositoryItemButtonEdit
         Public Property Increment As Decimal = 1D
-        Public Property MinValue As Decimal
-        Public Property MaxValue As Decimal
     End Class
 
     Public Class RepositoryItemComboBox

@@ -38,16 +38,12 @@ Namespace DevExpress.Utils
     ''' <summary>Which values of an AppearanceObject are in use.</summary>
     Public Class AppearanceOptions
         Public Property UseBackColor As Boolean
-        Public Property UseForeColor As Boolean
         Public Property UseFont As Boolean
-        Public Property UseTextOptions As Boolean
-        Public Property UseImage As Boolean
     End Class
 
     ''' <summary>Colours and font of a control part; applied to a WinForms control by ApplyTo.</summary>
     Public Class AppearanceObject
         Public Property BackColor As Color = Color.Empty
-        Public Property ForeColor As Color = Color.Empty
         Public Property Font As Font
         Public ReadOnly Property Options As New AppearanceOptions
 
@@ -59,7 +55,6 @@ Namespace DevExpress.Utils
                 Catch ex As ArgumentException ' a control that refuses transparent colours
                 End Try
             End If
-            If Options.UseForeColor AndAlso Not ForeColor.IsEmpty Then c.ForeColor = ForeColor
             If Options.UseFont AndAlso Font IsNot Nothing Then c.Font = Font
         End Sub
     End Class
@@ -67,7 +62,6 @@ Namespace DevExpress.Utils
     Public Class ToolTipItem
         Public Property Text As String = ""
         Public Property LeftIndent As Integer
-        Public Property Image As Image
     End Class
 
     Public Class ToolTipTitleItem
@@ -90,7 +84,6 @@ Namespace DevExpress.Utils
         Public Property ToolTip As String = ""
         Public Property ToolTipImage As Image
         Public Property IconType As ToolTipIconType = ToolTipIconType.None
-        Public Property SuperTip As SuperToolTip
     End Class
 
     ''' <summary>Shows hints (title, text, image) at a screen point in a small borderless window.</summary>
@@ -109,7 +102,6 @@ Namespace DevExpress.Utils
         Public Property Rounded As Boolean
         Public Property ShowBeak As Boolean
         Public Property ToolTipType As ToolTipType
-        Public Property AutoPopDelay As Integer = 5000
 
         Public Function CreateShowArgs() As ToolTipControllerShowEventArgs
             Return New ToolTipControllerShowEventArgs()
@@ -118,20 +110,11 @@ Namespace DevExpress.Utils
         ''' <summary>Shows the hint with its top-left corner near the screen point; replaces any shown hint.</summary>
         Public Sub ShowHint(ByVal args As ToolTipControllerShowEventArgs, ByVal screenPoint As Point)
             HideHint()
-            Dim title As String = args.Title
-            Dim text As String = args.ToolTip
-            If args.SuperTip IsNot Nothing AndAlso String.IsNullOrEmpty(text) Then text = args.SuperTip.ToString()
             Dim icon As Image = args.ToolTipImage
             If icon Is Nothing AndAlso args.IconType = ToolTipIconType.Information Then icon = SystemIcons.Information.ToBitmap()
-            m_Window = New HintWindow(title, text, icon)
+            m_Window = New HintWindow(args.Title, args.ToolTip, icon)
             m_Window.Location = New Point(screenPoint.X + 12, screenPoint.Y + 12)
             m_Window.Show()
-        End Sub
-
-        Public Sub ShowHint(ByVal text As String, ByVal screenPoint As Point)
-            Dim a As ToolTipControllerShowEventArgs = CreateShowArgs()
-            a.ToolTip = text
-            ShowHint(a, screenPoint)
         End Sub
 
         Public Sub HideHint()
