@@ -3,6 +3,7 @@
 ' GMaps.Instance), then the overlays' polygons, routes, markers and tooltips; it pans by dragging,
 ' zooms with the wheel, selects an area with Alt+drag and raises the marker and route events from
 ' its own hit tests.
+Imports System.Collections.Concurrent
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports System.Threading
@@ -272,28 +273,55 @@ Namespace GMap.NET.WindowsForms
             Dim key As String = TileKey(provider, zoom, tile)
             If Not m_Pending.Add(key) Then Return
             If m_Pending.Count = 1 Then RaiseEvent OnTileLoadStart()
-            ThreadPool.QueueUserWorkItem(Sub() LoadTile(provider, zoom, tile, key, mode))
+            QueueLoad(Sub() LoadTile(provider, zoom, tile, key, mode))
         End Sub
 
-        ' Runs on a pool thread: the tile's layers, drawn one on another.
+        ' Tiles load on a few threads of their own, the newest request first: HTTP on many pool
+        ' threads at once stalls for seconds under Mono.
+        Private Shared ReadOnly s_Loads As New BlockingCollection(Of Action)(New ConcurrentStack(Of Action)())
+        Private Shared s_Loaders As Integer
+
+        Private Shared Sub QueueLoad(work As Action)
+            If Interlocked.CompareExchange(s_Loaders, 4, 0) = 0 Then
+                For i As Integer = 1 To 4
+                    Dim t As New Thread(AddressOf LoaderLoop) With {.IsBackground = True, .Name = "GMap tile loader"}
+                    t.Start()
+                Next
+            End If
+            s_Loads.Add(work)
+        End Sub
+
+        Private Shared Sub LoaderLoop()
+            For Each work As Action In s_Loads.GetConsumingEnumerable()
+                Try
+                    work()
+                Catch ex As Exception
+                    Trace.WriteLine("GMap tile loader: " & ex.Message)
+                End Try
+            Next
+        End Sub
+
+        ' Runs on a loader thread: the tile's layers, drawn one on another.
         Private Sub LoadTile(provider As GMapProvider, zoom As Integer, tile As GPoint, key As String, mode As AccessMode)
             Dim img As Bitmap = Nothing
             ' A tile of a zoom or a provider left meanwhile is not loaded.
             Dim wanted As Boolean = zoom = m_Zoom AndAlso provider Is m_Provider
             If wanted Then
-                For Each layer As GMapProvider In provider.Overlays
-                    Dim ex As Exception = Nothing
-                    Using part As WindowsFormsImage = GMaps.Instance.GetImageFrom(layer, tile, zoom, mode, ex)
-                        If part Is Nothing Then Continue For
-                        If img Is Nothing Then
-                            img = New Bitmap(part.Img)
-                        Else
+                Try
+                    For Each layer As GMapProvider In provider.Overlays
+                        Dim ex As Exception = Nothing
+                        Using part As WindowsFormsImage = GMaps.Instance.GetImageFrom(layer, tile, zoom, mode, ex)
+                            If part Is Nothing Then Continue For
+                            If img Is Nothing Then img = New Bitmap(part.Img.Width, part.Img.Height)
                             Using g As Graphics = Graphics.FromImage(img)
                                 g.DrawImage(part.Img, 0, 0, img.Width, img.Height)
                             End Using
-                        End If
-                    End Using
-                Next
+                        End Using
+                    Next
+                Catch ex As Exception
+                    ' A tile that can't be drawn shows as none.
+                    Trace.WriteLine("GMap tile " & key & ": " & ex.Message)
+                End Try
             End If
             Try
                 BeginInvoke(New Action(Sub() TileArrived(key, img, wanted)))

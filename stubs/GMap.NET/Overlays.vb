@@ -182,7 +182,8 @@ End Namespace
 
 Namespace GMap.NET.WindowsForms.Markers
 
-    ''' <summary>A marker drawn as an image centred on its point.</summary>
+    ''' <summary>A picture centred on its point, marking a spot: not hit-tested by default, so the
+    ''' map pans and clicks as if it weren't there.</summary>
     Public Class GMapMarkerImage
         Inherits GMapMarker
 
@@ -191,6 +192,7 @@ Namespace GMap.NET.WindowsForms.Markers
         Public Sub New(p As PointLatLng, image As Image)
             MyBase.New(p)
             Me.Image = image
+            IsHitTestVisible = False
             Size = image.Size
             Offset = New Point(-image.Width \ 2, -image.Height \ 2)
         End Sub
