@@ -13,9 +13,9 @@ runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.consol
 passed=0; failed=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do
   # Each test assembly starts from a fresh settings folder of its own.
-  out=$(XDG_CONFIG_HOME=$(mktemp -d) xvfb-run -a mono "$runner" "$dll" -noshadow 2>&1)
+  out=$(XDG_CONFIG_HOME=$(mktemp -d) timeout 1200 xvfb-run -a mono "$runner" "$dll" -noshadow -noappdomain 2>&1)
   echo "$out"
-  summary=$(echo "$out" | grep -E "^ *(Total|=== TEST)" | grep -oE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" | tail -1)
+  summary=$(echo "$out" | grep -oE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" | tail -1)
   if [ -z "$summary" ]; then failed=$((failed + 1)); continue; fi
   read -r total errors fails <<< "$(echo "$summary" | grep -oE "[0-9]+" | tr '\n' ' ')"
   passed=$((passed + total - fails)); failed=$((failed + errors + fails))

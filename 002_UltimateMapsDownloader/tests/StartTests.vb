@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Program start: first run shows About, then the main window with a map window and its map
 ''' </summary>
+<Collection("Program")>
 Public Class StartTests
 
     <Fact>

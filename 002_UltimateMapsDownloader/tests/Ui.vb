@@ -4,6 +4,23 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
+''' Every test class belongs to this collection: they share the one running program, which is
+''' closed after the last test
+''' </summary>
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramFixture)
+End Class
+
+Public Class ProgramFixture
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Close()
+    End Sub
+End Class
+
+''' <summary>
 ''' Starts the program once through its own entry point, on a thread of its own, and lets the
 ''' tests act on its windows on that thread and answer its dialogs as a user would.
 ''' </summary>
@@ -30,6 +47,13 @@ Public Module Ui
         watcher.Start()
         WaitFor(Function() Application.OpenForms.OfType(Of frmMap).Any(Function(f) f.Visible))
         Run(Sub() Application.DoEvents())
+    End Sub
+
+    ''' <summary>Closes the program's main window, which ends the program</summary>
+    Public Sub Close()
+        If m_Program Is Nothing Then Return
+        MyAppForms.MainForm.BeginInvoke(New MethodInvoker(Sub() MyAppForms.MainForm.Close()))
+        m_Program.Join(10000)
     End Sub
 
     ''' <summary>Runs the action on the program's thread and waits for it</summary>
