@@ -9,11 +9,14 @@ fi
 dotnet build UltimateMapsDownloader.slnx -nologo -v q || exit 1
 . stubs/Services/run.sh
 export MONO_ENV_OPTIONS=-O=-deadce MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
-runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
 passed=0; failed=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do
+  # The runner sits beside the tests, so the program finds its files beside "its" exe.
+  dir=$(dirname "$dll"); cp -n "$runner"/* "$dir"/
   # Each test assembly starts from a fresh settings folder of its own.
-  out=$(XDG_CONFIG_HOME=$(mktemp -d) timeout 1200 xvfb-run -a mono "$runner" "$dll" -noshadow -noappdomain 2>&1)
+  out=$(cd "$dir" && XDG_CONFIG_HOME=$(mktemp -d) timeout 1200 \
+        xvfb-run -a mono xunit.console.exe "$(basename "$dll")" -noshadow -noappdomain 2>&1)
   echo "$out"
   summary=$(echo "$out" | grep -oE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" | tail -1)
   if [ -z "$summary" ]; then failed=$((failed + 1)); continue; fi

@@ -179,6 +179,16 @@ Public Module Ui
         Loop
     End Sub
 
+    ''' <summary>Clicks the ribbon item with this Tag, or this Caption when it has no Tag</summary>
+    Public Sub Click(ByVal ribbon As DevExpress.XtraBars.Ribbon.RibbonControl, ByVal tagOrCaption As String)
+        Run(Sub() ribbon.Items.Cast(Of DevExpress.XtraBars.BarItem)().First(Function(i) tagOrCaption.Equals(If(i.Tag, i.Caption.Trim()))).PerformClick())
+    End Sub
+
+    ''' <summary>The active map window</summary>
+    Public Function Map() As frmMap
+        Return Run(Function() MyAppForms.MainForm.MdiChildren.OfType(Of frmMap)().Last())
+    End Function
+
     ''' <summary>Messages shown since the count was n</summary>
     Public Function MessagesSince(ByVal n As Integer) As String
         SyncLock Messages
