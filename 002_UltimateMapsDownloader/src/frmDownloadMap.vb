@@ -652,7 +652,7 @@ Public Class frmDownloadMap
                                         If IO.File.Exists(sFileName) Then
                                             IO.File.Delete(sFileName)
                                         End If
-                                        bmpTile.Save(sFileName, SaveImageFormat)
+                                        bmpTile.Save(sFileName.Replace("\", IO.Path.DirectorySeparatorChar), SaveImageFormat)
                                         If chkCreateEsriJgwFile.Checked Then
                                             CreateEsriWorldFile(sFileName, pLT_Tile, pRB_Tile, bmpTile.Size)
                                         End If
@@ -738,7 +738,7 @@ Public Class frmDownloadMap
                         If IO.File.Exists(sFileName) Then
                             IO.File.Delete(sFileName)
                         End If
-                        bmpMaxSizeImage.Save(sFileName, SaveImageFormat)
+                        bmpMaxSizeImage.Save(sFileName.Replace("\", IO.Path.DirectorySeparatorChar), SaveImageFormat)
                         If chkCreateEsriJgwFile.Checked Then
                             CreateEsriWorldFile(sFileName, pLTLarge, pRBLarge, bmpMaxSizeImage.Size)
                         End If
@@ -778,7 +778,7 @@ Public Class frmDownloadMap
             If IO.File.Exists(sFileName) Then
                 IO.File.Delete(sFileName)
             End If
-            bmpResult.Save(sFileName, SaveImageFormat)
+            bmpResult.Save(sFileName.Replace("\", IO.Path.DirectorySeparatorChar), SaveImageFormat)
             If chkCreateEsriJgwFile.Checked Then
                 CreateEsriWorldFile(sFileName, pLT, pRB, bmpResult.Size)
             End If

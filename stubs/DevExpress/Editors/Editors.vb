@@ -46,6 +46,10 @@ Namespace DevExpress.XtraEditors
 
         Public Shared Function Show(ByVal owner As IWin32Window, ByVal text As String, ByVal caption As String,
                                     ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+            ' Mono's drawing isn't thread-safe (a box drawn on a worker thread crashes it): a box
+            ' asked for on another thread is shown on its owner's thread
+            Dim c = TryCast(owner, Control)
+            If c IsNot Nothing AndAlso c.InvokeRequired Then Return CType(c.Invoke(New Func(Of DialogResult)(Function() MessageBox.Show(owner, text, caption, buttons, icon))), DialogResult)
             Return MessageBox.Show(owner, text, caption, buttons, icon)
         End Function
 
