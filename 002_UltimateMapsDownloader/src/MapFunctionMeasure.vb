@@ -331,7 +331,7 @@ Public Class MapFunctionMeasure
             If _Coordinates.Count > 0 AndAlso _measureDialog.MeasureMode = Enums.MeasureMode.Distance Then
                 Dim lastMouseLocation As PointLatLng = _map.FromLocalToLatLng(location.X, location.Y)
                 Dim currentDistance As Double = GetDist(lastMouseLocation)
-                _measureDialog.TotalDistance = CDbl(_previousDistance + currentDistance)
+                _measureDialog.TotalDistance = CDbl(_previousDistance + _currentDistance + currentDistance)
                 _currentDistance += CDbl(currentDistance)
             End If
 

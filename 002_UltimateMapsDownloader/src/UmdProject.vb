@@ -246,7 +246,7 @@ Public Class UmdProject
 
         GMap1.Position = New PointLatLng(Convert.ToDouble(decimal.Parse(eCurrentPosition.GetAttribute("Lat"), nfi)), Convert.ToDouble(decimal.Parse(eCurrentPosition.GetAttribute("Lng"), nfi)))
 
-        m_CurrentMarker.Position = m_CurrentMarker.Position
+        m_CurrentMarker.Position = GMap1.Position
 
         GMap1.Zoom = Integer.Parse(eCurrentPosition.GetAttribute("Zoom"))
         GMap1.MapProvider = UmdMapType2GmapMapProvider(System.Enum.Parse(GetType(Enums.MapTypeFlag), eCurrentPosition.GetAttribute("MapServer"), True))
