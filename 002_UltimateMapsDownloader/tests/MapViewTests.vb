@@ -123,6 +123,9 @@ Public Class MapViewTests
                         GMaps.Instance.Mode = AccessMode.CacheOnly
                         GoToPlace(map, -33.8567844, 151.2152967)
                         Ui.Run(Sub() map.GMap1.Zoom = 19)
+                        ' Offline (cache only) the new tiles are not there
+                        Ui.WaitFor(Function() TileShare(map) < 0.5)
+                        Ui.Pump(300)
                         Ui.Click(map.RibbonControl1, "Reload")
                         Assert.Equal(AccessMode.CacheOnly, GMaps.Instance.Mode)
                         Ui.WaitFor(Function() TileShare(map) > 0.9)
