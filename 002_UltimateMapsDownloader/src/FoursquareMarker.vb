@@ -16,7 +16,10 @@ Public Class FoursquareMarker
         Me.Venue = v
         Me.Size = New Size(32, 32)
         Me.Offset = New Point(-16, -16)
-        Me.ToolTipText = MarkerName & vbCrLf & MarkerDescription
+        ' The map window shows the marker's info itself (a hint on hover): the map draws the
+        ' tooltip only when "Always Show Marker Info" asks for it.
+        Me.ToolTipMode = MarkerTooltipMode.Never
+        Me.ToolTipText = MarkerName & vbCrLf & VenueDescription()
     End Sub
 
     Public ReadOnly Property MarkerName As String
@@ -26,18 +29,26 @@ Public Class FoursquareMarker
     End Property
 
     ''' <summary>
-    ''' Category, address, city and country of the venue, one a line
+    ''' The tooltip text after its first line (the name): the venue's description and the tips
+    ''' added to it
     ''' </summary>
     Public ReadOnly Property MarkerDescription As String
         Get
-            Dim lines As New List(Of String)
-            If Venue.categories IsNot Nothing AndAlso Venue.categories.Count > 0 Then lines.Add(Venue.categories(0).name)
-            For Each s In New String() {Venue.location.address, Venue.location.city, Venue.location.country}
-                If Not String.IsNullOrEmpty(s) Then lines.Add(s)
-            Next
-            Return String.Join(vbCrLf, lines)
+            Return ToolTipText.Substring(ToolTipText.IndexOf(vbCrLf) + 2)
         End Get
     End Property
+
+    ''' <summary>
+    ''' Category, address, city and country of the venue, one a line
+    ''' </summary>
+    Private Function VenueDescription() As String
+        Dim lines As New List(Of String)
+        If Venue.categories IsNot Nothing AndAlso Venue.categories.Count > 0 Then lines.Add(Venue.categories(0).name)
+        For Each s In New String() {Venue.location.address, Venue.location.city, Venue.location.country}
+            If Not String.IsNullOrEmpty(s) Then lines.Add(s)
+        Next
+        Return String.Join(vbCrLf, lines)
+    End Function
 
     Public ReadOnly Property IconImage As Image
         Get

@@ -27,6 +27,7 @@ Public Class UmdMarker
         MyBase.New(p)
         Me.Size = New Size(32, 32)
         Me.Offset = New Point(-16, -32)
+        Me.ToolTip = New InfoToolTip()
     End Sub
 
     Public Sub New(ByVal wpt As wptType)
@@ -50,6 +51,23 @@ Public Class UmdMarker
     Public Overrides Sub OnRender(ByVal g As Graphics)
         g.DrawImage(IconImage, LocalPosition.X + Offset.X, LocalPosition.Y + Offset.Y, Size.Width, Size.Height)
     End Sub
+
+    ''' <summary>
+    ''' The box "Always Show Marker Info" draws: the marker's name and description, as its hover
+    ''' info shows them
+    ''' </summary>
+    Private Class InfoToolTip
+        Inherits GMap.NET.WindowsForms.ToolTips.GMapToolTip
+
+        Public Overrides Sub OnRender(ByVal g As Graphics, ByVal marker As GMapMarker)
+            Dim text As String = marker.ToolTipText
+            With DirectCast(marker, UmdMarker)
+                marker.ToolTipText = (.MarkerName & vbCrLf & .MarkerDescription).Trim()
+            End With
+            MyBase.OnRender(g, marker)
+            marker.ToolTipText = text
+        End Sub
+    End Class
 
 #Region "POI icons"
     Private Shared m_IconImages As ImageList = Nothing

@@ -96,7 +96,7 @@ Public Class UmdProject
         m_overlayRoutes.Routes.Clear()
 
         m_CurrentMarker = New GMap.NET.WindowsForms.Markers.GMapMarkerImage(GMap1.Position, My.Resources.Arrow16)
-        m_overlayRoutes.Markers.Add(m_CurrentMarker)
+        m_overlayMarkers.Markers.Add(m_CurrentMarker)
 
         GMap1.Position = m_CurrentMarker.Position
         GMap1.Zoom = 3
@@ -401,8 +401,8 @@ Public Class UmdProject
                 p = New PointLatLng(v1.location.lat, v1.location.lng)
 
                 Dim exists = False
-                For j = 0 To m_overlayMarkers.Markers.Count - 1
-                    If m_overlayMarkers.Markers(j).Position = p Then
+                For j = 0 To m_overlayForsquareMarkers.Markers.Count - 1
+                    If m_overlayForsquareMarkers.Markers(j).Position = p Then
                         exists = True
                         Exit For
                     End If

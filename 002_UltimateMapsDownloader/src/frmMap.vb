@@ -230,9 +230,9 @@ Public Class frmMap
           UmdProject.SetRouteStart(UmdProject.CurrentMarker.Position)
 
         Case "Add Point to Route"
-          ' From a context menu, the right-clicked marker is used. From the ribbon, the current
-          ' marker is used.
-          If e.Link.IsLinkInMenu Then
+          ' From a marker's context menu, the right-clicked marker is used. From the ribbon or the
+          ' location menu, the current marker is used.
+          If e.Link.IsLinkInMenu AndAlso m_markerRightClick IsNot Nothing Then
             If m_markerRightClick IsNot Nothing Then
               UmdProject.AddPointToRoute(m_markerRightClick.Position)
             End If

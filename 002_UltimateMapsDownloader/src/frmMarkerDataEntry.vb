@@ -80,6 +80,7 @@ Public Class frmMarkerDataEntry
     Public Sub BindData()
         Me.txtName.Text             = Me.m_Marker.MarkerName
         Me.txtDescription.Text      = Me.m_Marker.MarkerDescription
+        Me.txtURL.Text              = Me.m_Marker.URL
         Me.pbxIcon.Image            = Me.m_Marker.IconImage
         Me.nmbLat.Value             = Me.m_Marker.Position.Lat
         Me.nmbLng.Text              = Me.m_Marker.Position.Lng
