@@ -4,6 +4,7 @@
 cd "$(dirname "$0")"
 exe=002_UltimateMapsDownloader/src/bin/Debug/net48/UltimateMapsDownloader.exe
 [ -f "$exe" ] || dotnet build UltimateMapsDownloader.slnx -nologo -v q || exit 1
+export MONO_ENV_OPTIONS=-O=-deadce
 . stubs/Services/run.sh
-export MONO_ENV_OPTIONS=-O=-deadce MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
+export MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
 if [ -n "${DISPLAY:-}" ]; then mono "$exe"; else xvfb-run -a mono "$exe"; fi

@@ -7,8 +7,9 @@ if [ -n "$missing" ]; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $missing >/dev/null || exit 1
 fi
 dotnet build UltimateMapsDownloader.slnx -nologo -v q || exit 1
+export MONO_ENV_OPTIONS=-O=-deadce
 . stubs/Services/run.sh
-export MONO_ENV_OPTIONS=-O=-deadce MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
+export MONO_IOMAP=all http_proxy=$UMD_SERVICES_URL no_proxy=127.0.0.1,localhost
 runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
 passed=0; failed=0
 for dll in */tests/bin/Debug/net48/*.Tests.dll; do

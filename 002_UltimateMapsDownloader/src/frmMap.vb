@@ -263,7 +263,7 @@ Public Class frmMap
           '-------------------------------------------------------
           'Download Map
         Case "Download Selected Area"
-          If UmdProject.BottomRightMarker IsNot Nothing AndAlso UmdProject.TopLeftMarker IsNot Nothing Then
+          If UmdProject.IsDownloadAreaSelectd Then
             Dim dlg As New frmDownloadMap(Me.UmdProject)
             dlg.Owner = Me
             dlg.FirstCorner = UmdProject.TopLeftMarker.Position

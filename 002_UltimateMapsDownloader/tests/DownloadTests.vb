@@ -130,6 +130,19 @@ Public Class DownloadTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub WithoutSelectedAreaTheDialogIsNotOpened()
+        Ui.Start()
+        Dim map = Ui.Map()
+        Ui.AnswerMessage(DialogResult.Yes)
+        Ui.Click(map.RibbonControl1, "Clear Selected Area")
+        Dim n = Ui.Messages.Count
+        Ui.AnswerMessage(DialogResult.OK)
+        Ui.Click(map.RibbonControl1, "Download Selected Area")
+        Assert.Contains("Please select area to download", Ui.MessagesSince(n))
+        Assert.False(Ui.Run(Function() Application.OpenForms.OfType(Of frmDownloadMap)().Any()))
+    End Sub
+
     ''' <summary>
     ''' Selects the area with the corner items, clicks Download Selected Area, lets act fill the
     ''' dialog, answers the message boxes in turn, waits for the download's end (or the dialog

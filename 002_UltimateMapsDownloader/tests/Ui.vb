@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: AfterEachTest>
 
 ''' <summary>
 ''' Every test class belongs to this collection: they share the one running program, which is
@@ -28,6 +29,7 @@ Public Module Ui
     Private m_Program As Thread = Nothing
     Private ReadOnly m_Answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly m_Done As New HashSet(Of Form)
+    Private ReadOnly m_Acts As New Dictionary(Of Form, Action(Of Form))
     ''' <summary>Text of every message box shown, in order</summary>
     Public ReadOnly Messages As New List(Of String)
 
@@ -45,7 +47,9 @@ Public Module Ui
         Dim watcher As New Thread(AddressOf Watch)
         watcher.IsBackground = True
         watcher.Start()
-        WaitFor(Function() Application.OpenForms.OfType(Of frmMap).Any(Function(f) f.Visible))
+        ' The map window has loaded when its project is made and the status bar is idle again.
+        WaitFor(Function() Application.OpenForms.OfType(Of frmMap).Any(Function(f) f.Visible AndAlso f.UmdProject IsNot Nothing) AndAlso
+                           MyAppForms.MainForm.lblStatusBarText.Caption.StartsWith("Ultimate Maps Downloader."))
         Run(Sub() Application.DoEvents())
     End Sub
 
@@ -92,6 +96,15 @@ Public Module Ui
             Thread.Sleep(50)
         Loop
     End Sub
+
+    ''' <summary>Drops the answers not used yet; gives their count</summary>
+    Public Function ForgetAnswers() As Integer
+        SyncLock m_Answers
+            Dim n = m_Answers.Count
+            m_Answers.Clear()
+            Return n
+        End SyncLock
+    End Function
 
     ''' <summary>Answers the next form of type T that is shown, on the program's thread</summary>
     Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
@@ -152,7 +165,16 @@ Public Module Ui
                 Continue Do
             End Try
             For Each f In forms
-                If Not f.Visible OrElse m_Done.Contains(f) Then Continue For
+                If Not f.Visible Then Continue For
+                If m_Done.Contains(f) Then
+                    ' A message box answered before its dialog loop ran is still open: answer again.
+                    If IsMessageBox(f) AndAlso m_Acts.ContainsKey(f) AndAlso Date.Now - seen(f) > TimeSpan.FromSeconds(1) Then
+                        seen(f) = Date.Now
+                        Dim again = f
+                        f.BeginInvoke(New MethodInvoker(Sub() m_Acts(again)(again)))
+                    End If
+                    Continue For
+                End If
                 If IsMessageBox(f) AndAlso Not seen.ContainsKey(f) Then
                     seen(f) = Date.Now
                     SyncLock Messages
@@ -172,6 +194,8 @@ Public Module Ui
                 End If
                 If act IsNot Nothing Then
                     m_Done.Add(f)
+                    m_Acts(f) = act
+                    If IsMessageBox(f) Then seen(f) = Date.Now
                     Dim form = f
                     f.BeginInvoke(New MethodInvoker(Sub() act(form)))
                 End If
@@ -197,3 +221,18 @@ Public Module Ui
     End Function
 
 End Module
+
+''' <summary>
+''' After each test: answers it queued but didn't use are dropped, so they can't answer the next
+''' test's dialogs, and the pointer leaves the map, so that no map window still gets its moves
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly)>
+Public Class AfterEachTestAttribute
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub After(ByVal methodUnderTest As System.Reflection.MethodInfo)
+        Ui.ForgetAnswers()
+        Cursor.Position = Point.Empty
+        Ui.Pump(100)
+    End Sub
+End Class

@@ -551,6 +551,8 @@ Namespace GMap.NET.WindowsForms
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            ' Mono may still hand a closed map a mouse move that was queued before it closed.
+            If IsDisposed OrElse Disposing Then Return
             If m_SelectStart.HasValue Then
                 m_SelectEnd = e.Location
                 Invalidate()
