@@ -106,7 +106,7 @@ Public Class MyAppSettings
                 If dte.Length > 0 Then
                     Return Date.Parse(dte)
                 Else
-                    SetAppConfig("DFR", DateTime.Now.ToString("yyyy-MM-dd hh:mm:ss"), True)
+                    SetAppConfig("DFR", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), True)
                 End If
             Catch
                 If (Debugger.IsAttached) Then Throw
