@@ -206,14 +206,14 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub SkinPickedInGalleryIsAppliedAndKept()
-        Dim before = MyAppSettings.ApplicationStyle
+        Dim before = MyAppSettings.ApplicationStyle, skin = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
         Try
             Ui.Run(Sub() Ui.AllControls(DropDown(Win.galSkins).OfType(Of ToolStripControlHost)().First().Control).OfType(Of Button)().First(Function(b) b.Text = "Coffee").PerformClick())
             Assert.Equal("Coffee", MyAppSettings.ApplicationStyle)
             Assert.Equal("Coffee", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
         Finally
             MyAppSettings.ApplicationStyle = before
-            DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName = before
+            DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName = skin
         End Try
     End Sub
 
