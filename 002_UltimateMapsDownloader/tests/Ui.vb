@@ -233,6 +233,6 @@ Public Class AfterEachTestAttribute
     Public Overrides Sub After(ByVal methodUnderTest As System.Reflection.MethodInfo)
         Ui.ForgetAnswers()
         Cursor.Position = Point.Empty
-        Ui.Pump(100)
+        Ui.Pump(500)
     End Sub
 End Class
