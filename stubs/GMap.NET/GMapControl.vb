@@ -441,6 +441,7 @@ Namespace GMap.NET.WindowsForms
         ' A bar of a round length (1, 2 or 5 times a power of ten) at most 100 pixels long.
         Private Sub DrawScale(g As Graphics)
             Dim metersPerPixel As Double = Math.Cos(m_Position.Lat * Math.PI / 180) * 2 * Math.PI * 6378137 / Projection.MapSize(m_Zoom)
+            If Not metersPerPixel > 0 Then Return ' a latitude beyond the poles has no scale
             Dim meters As Double = 10 ^ Math.Floor(Math.Log10(metersPerPixel * 100))
             If meters * 5 <= metersPerPixel * 100 Then
                 meters *= 5

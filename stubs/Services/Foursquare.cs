@@ -333,6 +333,7 @@ namespace Services
             }
             string top = name.Split('_')[0], last = name.Substring(name.LastIndexOf('_') + 1);
             Color color = top == "food" ? Color.DarkOrange : top == "arts" ? Color.MediumPurple : top == "outdoors" ? Color.SeaGreen : Color.SteelBlue;
+            lock (Program.Drawing)
             using (var bmp = new Bitmap(size, size))
             using (var g = Graphics.FromImage(bmp))
             using (var brush = new SolidBrush(color))

@@ -63,6 +63,7 @@ namespace Services
             }
             Color back = ProviderColor(provider);
             Color ink = Color.FromArgb(back.R / 3, back.G / 3, back.B / 3);
+            lock (Program.Drawing)
             using (var bmp = new Bitmap(256, 256))
             using (var g = Graphics.FromImage(bmp))
             using (var pen = new Pen(ink))

@@ -11,6 +11,8 @@ namespace Services
 {
     public static class Program
     {
+        // libgdiplus draws text unsafely from several threads at once: one drawing at a time.
+        public static readonly object Drawing = new object();
         public static string DataFolder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data");
 
         public static void Main(string[] args)
