@@ -46,35 +46,7 @@ Namespace DevExpress.XtraEditors.Controls
 
     ''' <summary>The items of a ComboBoxEdit; Changed is raised on every change.</summary>
     Public Class ComboBoxItemCollection
-        Inherits Collection(Of Object)
-
-        Public Event Changed As EventHandler
-
-        Public Sub AddRange(ByVal items As IEnumerable)
-            For Each o As Object In items
-                Add(o)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Object)
-            MyBase.InsertItem(index, item)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As Object)
-            MyBase.SetItem(index, item)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
+        Inherits DevExpress.XtraBars.ChangeCollection(Of Object)
     End Class
 
     Public Class LookUpColumnInfo

@@ -50,7 +50,7 @@ Namespace DevExpress.XtraBars
         End Sub
     End Class
 
-    ''' <summary>A list that runs an action for every element put in; AddRange as the designers call it.</summary>
+    ''' <summary>A list that runs an action for every element put in and raises Changed on every change; AddRange as the designers call it.</summary>
     Public Class ChangeCollection(Of T)
         Inherits Collection(Of T)
 
@@ -79,6 +79,12 @@ Namespace DevExpress.XtraBars
 
         Protected Overrides Sub RemoveItem(ByVal index As Integer)
             MyBase.RemoveItem(index)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As T)
+            MyBase.SetItem(index, item)
+            If m_OnAdd IsNot Nothing Then m_OnAdd(item)
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
 
