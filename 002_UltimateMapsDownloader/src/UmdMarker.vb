@@ -14,7 +14,17 @@ Public Class UmdMarker
     Public m_wptWaypoint As wptType = Nothing
 
     Public Property MarkerName As String = ""
-    Public Property MarkerDescription As String = ""
+    ''' <summary>
+    ''' The marker's description: its ToolTipText, which the map project file keeps as "Text"
+    ''' </summary>
+    Public Property MarkerDescription As String
+        Get
+            Return ToolTipText
+        End Get
+        Set(ByVal value As String)
+            ToolTipText = value
+        End Set
+    End Property
     ''' <summary>
     ''' POI key "Group#Name" of IconImages
     ''' </summary>

@@ -373,9 +373,9 @@ Public Class UmdProject
                 marker2.ToolTipText = GetLocationInfo(marker2.Position) & " (" & route.Distance.ToString("#,##0.00") & " km)"
                 m_overlayRoutes.Markers.Add(marker2)
 
+                If m_RouteEnd Is Nothing Then m_RouteStart.Position = route.From
                 m_RouteEnd = marker2
 
-                m_RouteStart.Position = route.From
                 m_RouteEnd.Position = route.To
             Else
                 ShowWarning("We're sorry: we're unable to generate this route. We found no results for the locations you provided.", "Ultimate Maps Downloader")

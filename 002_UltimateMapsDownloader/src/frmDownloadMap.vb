@@ -371,9 +371,9 @@ Public Class frmDownloadMap
             lblStatus.Text = "Ultimate Maps Downloader"
             btnRun.Text = "Start"
             btnRun.ImageIndex = 0
-            ' The save group stays disabled while cache-only is checked, just as the
-            ' CheckedChanged handler sets it.
-            grpLeftTop.Enabled = True : grpRBot.Enabled = True : grpSave.Enabled = Not chkJustCacheTilesForOfflineUse.Checked : flgServers.Enabled = True
+            ' The save options stay greyed while cache-only is checked, as the CheckedChanged
+            ' handler sets them.
+            grpLeftTop.Enabled = True : grpRBot.Enabled = True : grpSave.Enabled = True : flgServers.Enabled = True
             txtMapDescription.Enabled = True : flgZoomLevels.Enabled = True : chkJustCacheTilesForOfflineUse.Enabled = True
             Dim sTmp As Object = "Finish. Total tiles downloaded {0}/{1}."
             ' The {2} placeholder is included only when errors occurred. The extra format argument
@@ -396,7 +396,10 @@ Public Class frmDownloadMap
     End Sub
 
     Private Sub chkJustCacheTilesForOfflineUse_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkJustCacheTilesForOfflineUse.CheckedChanged
-        grpSave.Enabled = Not chkJustCacheTilesForOfflineUse.Checked
+        ' The switch sits in grpSave itself, so it stays enabled and only the other options are greyed.
+        For Each c As Control In grpSave.Controls
+            c.Enabled = c Is chkJustCacheTilesForOfflineUse OrElse Not chkJustCacheTilesForOfflineUse.Checked
+        Next
     End Sub
 
     Private Sub nmbLargerTileSize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nmbLargerTileSize.ValueChanged
@@ -595,10 +598,12 @@ Public Class frmDownloadMap
                                 If iPlusX = 0 And iPlusY = 0 Then pLT = pLT_Tile
                                 If iPlusX = MatrixSize.Width - 1 And iPlusY = MatrixSize.Height - 1 Then pRB = pRB_Tile
                                 If bCreateBigTiles Then
-                                    ' These corners are taken from the first and last cells of the
-                                    ' current block and are used for the large tile's world file.
+                                    ' These corners are taken at the first cell of the current
+                                    ' block: its top left and the outer corner of the whole block,
+                                    ' as large as the saved canvas also at the matrix's edges. They
+                                    ' are used for the large tile's world file.
                                     If iLargeCellX = 0 And iLargeCellY = 0 Then pLTLarge = pLT_Tile
-                                    If iLargeCellX = iLargeTileMultiplyer - 1 And iLargeCellY = iLargeTileMultiplyer - 1 Then pRBLarge = pRB_Tile
+                                    If iLargeCellX = 0 And iLargeCellY = 0 Then pRBLarge = MapType.Projection.FromPixelToLatLng(New GPoint(pixStart.X + MapType.Projection.TileSize.Width * iLargeTileMultiplyer, pixStart.Y + MapType.Projection.TileSize.Height * iLargeTileMultiplyer), Zoom)
                                 End If
                             Catch ex As Exception
 

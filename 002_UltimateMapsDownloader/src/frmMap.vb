@@ -941,9 +941,11 @@ Public Class frmMap
   Public Sub LoadProject(ByVal fname As String)
     UmdProject.LoadProject(fname)
     ShowSelectedDownloadArea()
-    ' The window title is the file name after the last backslash. With no backslash, LastIndexOf
-    ' returns -1 and the whole string is used. Print reuses this title as the document name.
-    Text = fname.Substring(fname.LastIndexOf("\") + 1)
+    SetMapStatus()
+    ' The window title is the file name after the last backslash or system separator. With
+    ' neither, LastIndexOfAny returns -1 and the whole string is used. Print reuses this title as
+    ' the document name.
+    Text = fname.Substring(fname.LastIndexOfAny(New Char() {"\"c, IO.Path.DirectorySeparatorChar}) + 1)
   End Sub
 
   Private Sub FindLocation()
@@ -1018,7 +1020,7 @@ Public Class frmMap
         ' The captured image is disposed whether or not the user saves it.
         Using (ima)
           If sv.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            ima.Save(sv.FileName)
+            ima.Save(sv.FileName, If(sv.FilterIndex = 2, Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
             MyAppContext.StatusBarText = "Saving: " & sv.FileName
             MessageBox.Show("Image saved! File name: " & sv.FileName, "Ultimate Maps Downloader", MessageBoxButtons.OK, MessageBoxIcon.Information)
           End If

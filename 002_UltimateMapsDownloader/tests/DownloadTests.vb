@@ -25,7 +25,7 @@ Public Class DownloadTests
                                  f.cmbTileName.Text = "{Path}\{Description}\{MapServer}\Zoom_{Zoom}\Tile_{X}x{Y}_{i}x{j}"
                                  f.chkCombineTilesIntoLargeImage.Checked = True
                                  f.chkCombinetilesinlargertiles.Checked = True
-                                 f.nmbLargerTileSize.Value = 2
+                                 f.nmbLargerTileSize.Value = 3
                                  f.chkCreateEsriJgwFile.Checked = True
                                  f.chkCreateTxtFileWithTileCoordinates.Checked = True
                                  f.btnRun.PerformClick()
@@ -43,8 +43,7 @@ Public Class DownloadTests
                         Using img = Image.FromFile(Path.Combine(folder, name))
                             Assert.Equal(New Size(256, 256), img.Size)
                         End Using
-                        CheckWorldFile(Path.Combine(folder, name), z, x0 + i, x0 + j, 1, 256)
-                        Assert.Contains(coordinates, Function(l) l.StartsWith(name & vbTab))
+                        CheckWorldFile(Path.Combine(folder, name), z, x0 + i, x0 + j, 1, 256, coordinates)
                     Next
                 Next
                 Dim combined = Path.Combine(folder, String.Format("{0}_OpenStreetMap_Zoom{1}.png", desc, z))
@@ -52,7 +51,8 @@ Public Class DownloadTests
                     Assert.Equal(New Size(512, 512), img.Size)
                 End Using
                 CheckWorldFile(combined, z, x0, x0, 2, 512)
-                CheckWorldFile(Path.Combine(folder, String.Format("{0}_OpenStreetMap_Zoom{1}_LargeTile_00x00.png", desc, z)), z, x0, x0, 2, 512)
+                ' Larger tiles of 3x3 on 2x2 tiles: the one block is an edge block, its image 3x3 tiles large
+                CheckWorldFile(Path.Combine(folder, String.Format("{0}_OpenStreetMap_Zoom{1}_LargeTile_00x00.png", desc, z)), z, x0, x0, 3, 768, coordinates)
                 Assert.Equal(7, coordinates.Length)
             Next
         Finally
@@ -117,6 +117,15 @@ Public Class DownloadTests
                                      f.chkJustCacheTilesForOfflineUse.Checked = True
                                      f.btnRun.PerformClick()
                                  End Sub, DialogResult.Yes, DialogResult.OK)
+            ' Reopened, the dialog is still cache-only: the switch can be turned off, the save options are greyed until then
+            Dim states As Boolean() = Nothing
+            Download(Sub(f)
+                         states = {f.chkJustCacheTilesForOfflineUse.Checked, f.chkJustCacheTilesForOfflineUse.Enabled, f.txtPath.Enabled, False}
+                         f.chkJustCacheTilesForOfflineUse.Checked = False
+                         states(3) = f.txtPath.Enabled
+                         f.Close()
+                     End Sub)
+            Assert.Equal({True, True, False, True}, states)
             Assert.Contains("Finish. Total tiles downloaded 4/4.", texts)
             Assert.Empty(Directory.GetFileSystemEntries(dir))
             Dim osm = Helpers.UmdMapType2GmapMapProvider(Enums.MapTypeFlag.OpenStreetMap)
@@ -180,6 +189,7 @@ Public Class DownloadTests
         f.txtPath.Text = dir
         f.flgServers.Value = Enums.MapTypeFlag.OpenStreetMap
         f.flgZoomLevels.Value = zoomFlags
+        f.chkJustCacheTilesForOfflineUse.Checked = False
     End Sub
 
     Private Shared Function NewFolder() As String
@@ -188,9 +198,10 @@ Public Class DownloadTests
 
     ''' <summary>
     ''' The world file beside an image of size x size pixels whose top left tile is (x, y) at zoom
-    ''' z and which spans tiles x tiles per side, against the Web Mercator tile edges
+    ''' z and which spans tiles x tiles per side, against the Web Mercator tile edges; and its row
+    ''' of the coordinates file when given
     ''' </summary>
-    Private Shared Sub CheckWorldFile(ByVal image As String, ByVal z As Integer, ByVal x As Integer, ByVal y As Integer, ByVal tiles As Integer, ByVal size As Integer)
+    Private Shared Sub CheckWorldFile(ByVal image As String, ByVal z As Integer, ByVal x As Integer, ByVal y As Integer, ByVal tiles As Integer, ByVal size As Integer, Optional ByVal coordinates As String() = Nothing)
         Dim lng = Function(tx As Integer) tx / 2 ^ z * 360 - 180
         Dim lat = Function(ty As Integer) Math.Atan(Math.Sinh(Math.PI * (1 - 2 * ty / 2 ^ z))) * 180 / Math.PI
         Dim cellX = (lng(x + tiles) - lng(x)) / size, cellY = (lat(y + tiles) - lat(y)) / size
@@ -198,6 +209,12 @@ Public Class DownloadTests
         Dim expected = {cellX, 0, 0, cellY, lng(x) + cellX / 2, lat(y) + cellY / 2}
         For k = 0 To 5
             Assert.Equal(expected(k), lines(k), 9)
+        Next
+        If coordinates Is Nothing Then Return
+        Dim row = coordinates.Single(Function(l) l.StartsWith(Path.GetFileName(image) & vbTab)).Split(vbTab)
+        Dim corners = {lat(y), lng(x), lat(y + tiles), lng(x + tiles)}
+        For k = 0 To 3
+            Assert.Equal(corners(k), Double.Parse(row(k + 1)), 6)
         Next
     End Sub
 

@@ -188,6 +188,11 @@ Public Class MapItemsTests
 
             Mouse(map, route.Points(5))
             Assert.StartsWith("Route length: " & route.Distance.ToString("#,##0.##") & " km", Hint(map))
+            ' A second point adds a segment; the start pin stays at the route's start
+            Mouse(map, New PointLatLng(48.8698, 2.3075), MouseButtons.Right)
+            MenuClick(map.popmenuLocation, "Add Point to Route")
+            Assert.Equal(2, Ui.Run(Function() map.UmdProject.Routes.Routes.Count))
+            Assert.Equal(Eiffel, Ui.Run(Function() map.UmdProject.Routes.Markers.OfType(Of PinMarker)().Single(Function(m) m.PinType = PinMarker.PinTypeEnum.PinRouteStart).Position))
 
             Ui.Run(Sub()
                        map.UmdProject.CurrentMarker.Position = Cairo

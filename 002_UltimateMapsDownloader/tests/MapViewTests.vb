@@ -261,14 +261,15 @@ Public Class MapViewTests
 
     <Fact>
     Public Sub SaveMapImageAndCopyMapToClipboard()
-        Dim file = Path.Combine(Path.GetTempPath(), "umd-view-" & Guid.NewGuid().ToString("N") & ".png")
+        Dim file = Path.Combine(Path.GetTempPath(), "umd-view-" & Guid.NewGuid().ToString("N") & ".jpg")
         WithMap(Sub(map)
                     Dim size = Ui.Run(Function() map.GMap1.Size)
-                    Ui.AnswerFile(file)
+                    Ui.AnswerFile(file, 2)
                     Ui.AnswerMessage(DialogResult.OK)
                     Ui.Click(map.RibbonControl1, "Save Curren Map Image")
                     Using img = Image.FromFile(file)
                         Assert.Equal(size, img.Size)
+                        Assert.Equal(Imaging.ImageFormat.Jpeg, img.RawFormat)
                     End Using
                     ' Mono's X11 clipboard holds no images, so only a failure can be seen here
                     Dim n = Ui.Messages.Count
@@ -308,8 +309,11 @@ Public Class MapViewTests
     <Fact>
     Public Sub MapProjectSavedThenOpenedGivesSameMap()
         Dim file = Path.Combine(Path.GetTempPath(), "umd-view-" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim description As String = Nothing
         WithMap(Sub(map)
                     GoToPlace(map, 35.6894875, 139.6917064)
+                    Ui.Click(map.RibbonControl1, "Add marker")
+                    description = Ui.Run(Function() map.UmdProject.Markers.Markers.OfType(Of UmdMarker)().Single().MarkerDescription)
                     Ui.Click(map.RibbonControl1, "Set top left corner")
                     GoToPlace(map, 35.65, 139.75)
                     Ui.Click(map.RibbonControl1, "Set bottom right corner")
@@ -333,6 +337,10 @@ Public Class MapViewTests
                 Dim area = Ui.Run(Function() map.UmdProject.Polygons.Polygons.Single().Points.ToList())
                 AssertAt(35.65, 139.6917064, area(0))
                 AssertAt(35.6894875, 139.75, area(2))
+                Assert.NotEmpty(description)
+                Assert.Equal(description, Ui.Run(Function() map.UmdProject.Markers.Markers.OfType(Of UmdMarker)().Single().MarkerDescription))
+                Dim caption = AlreLor.ApplicationBuildingBlocks.EnumDescriptionAttribute.GetEnumDescription(Enums.MapTypeFlag.BingHybrid)
+                Assert.Equal({caption, caption, Path.GetFileName(file)}, Ui.Run(Function() {map.btnMapType.Caption, MyAppForms.MainForm.lblMapServer.Caption, map.Text}))
                 ' Zooming in keeps the opened map's place
                 Ui.Click(map.RibbonControl1, "ZoomIn")
                 AssertAt(35.65, 139.75, Position(map))

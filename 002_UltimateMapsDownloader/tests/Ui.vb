@@ -120,11 +120,12 @@ Public Module Ui
         End SyncLock
     End Sub
 
-    ''' <summary>Answers the next open or save file dialog with the file name</summary>
-    Public Sub AnswerFile(ByVal fileName As String)
+    ''' <summary>Answers the next open or save file dialog with the file name (and the filter of the 1-based index)</summary>
+    Public Sub AnswerFile(ByVal fileName As String, Optional ByVal filterIndex As Integer = 0)
         SyncLock m_Answers
             m_Answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(AddressOf IsFileDialog,
                 Sub(f)
+                    If filterIndex > 0 Then AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDownList AndAlso c.Items.Count > 1).SelectedIndex = filterIndex - 1
                     Dim combo = AllControls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                     combo.Text = fileName
                     AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Contains("Open") OrElse b.Text.Contains("Save")).PerformClick()
