@@ -86,11 +86,16 @@ Namespace DevExpress.Utils
         Public Property IconType As ToolTipIconType = ToolTipIconType.None
     End Class
 
-    ''' <summary>Shows hints (title, text, image) at a screen point in a small borderless window.</summary>
+    ''' <summary>
+    ''' Shows hints (title, text, image) at a screen point in a small borderless window. A hint goes
+    ''' by itself after AutoHideDelay, when the pointer moves off it, or on a press on it, which goes
+    ''' on to the window under it.
+    ''' </summary>
     Public Class ToolTipController
         Inherits Component
 
         Private m_Window As HintWindow
+        Private WithEvents m_Timer As New Timer
 
         Public Sub New()
         End Sub
@@ -102,6 +107,8 @@ Namespace DevExpress.Utils
         Public Property Rounded As Boolean
         Public Property ShowBeak As Boolean
         Public Property ToolTipType As ToolTipType
+        ''' <summary>Milliseconds a hint stays up at most.</summary>
+        Public Property AutoHideDelay As Integer = 5000
 
         Public Function CreateShowArgs() As ToolTipControllerShowEventArgs
             Return New ToolTipControllerShowEventArgs()
@@ -112,12 +119,19 @@ Namespace DevExpress.Utils
             HideHint()
             Dim icon As Image = args.ToolTipImage
             If icon Is Nothing AndAlso args.IconType = ToolTipIconType.Information Then icon = SystemIcons.Information.ToBitmap()
-            m_Window = New HintWindow(args.Title, args.ToolTip, icon)
+            m_Window = New HintWindow(Me, args.Title, args.ToolTip, icon)
             m_Window.Location = New Point(screenPoint.X + 12, screenPoint.Y + 12)
             m_Window.Show()
+            m_Timer.Interval = Math.Max(1, AutoHideDelay)
+            m_Timer.Start()
+        End Sub
+
+        Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
+            HideHint()
         End Sub
 
         Public Sub HideHint()
+            m_Timer.Stop()
             If m_Window IsNot Nothing Then
                 m_Window.Close()
                 m_Window.Dispose()
@@ -134,7 +148,10 @@ Namespace DevExpress.Utils
         End Property
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-            If disposing Then HideHint()
+            If disposing Then
+                HideHint()
+                m_Timer.Dispose()
+            End If
             MyBase.Dispose(disposing)
         End Sub
 
@@ -143,8 +160,10 @@ Namespace DevExpress.Utils
 
             Public ReadOnly Title As String
             Public ReadOnly Body As String
+            Private ReadOnly m_Owner As ToolTipController
 
-            Public Sub New(ByVal title As String, ByVal body As String, ByVal icon As Image)
+            Public Sub New(ByVal owner As ToolTipController, ByVal title As String, ByVal body As String, ByVal icon As Image)
+                m_Owner = owner
                 Me.Title = If(title, "")
                 Me.Body = If(body, "")
                 FormBorderStyle = FormBorderStyle.None
@@ -171,6 +190,29 @@ Namespace DevExpress.Utils
                 Dim w As Integer = Math.Max(lblTitle.Right, lblBody.Right) + pad
                 Dim h As Integer = Math.Max(lblBody.Bottom, If(pic Is Nothing, 0, pic.Bottom)) + pad
                 ClientSize = New Size(w, h)
+                For Each c As Control In Controls.Cast(Of Control)().Concat({Me})
+                    AddHandler c.MouseLeave, Sub(s, e) If Not Bounds.Contains(Cursor.Position) Then m_Owner.HideHint()
+                    AddHandler c.MouseDown, AddressOf PassPress
+                Next
+            End Sub
+
+            ''' <summary>A press on the hint closes it and goes on to the innermost control of the program's window under it.</summary>
+            Private Sub PassPress(ByVal sender As Object, ByVal e As MouseEventArgs)
+                Dim p As Point = Cursor.Position
+                m_Owner.HideHint()
+                Dim c As Control = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso Not f.IsMdiChild AndAlso f.Bounds.Contains(p))
+                Dim child As Control = c
+                While child IsNot Nothing
+                    c = child
+                    child = c.GetChildAtPoint(c.PointToClient(p), GetChildAtPointSkip.Invisible)
+                End While
+                If c Is Nothing Then Return
+                ' The button-down message (WM_LBUTTONDOWN, WM_RBUTTONDOWN, WM_MBUTTONDOWN) as the window gets it
+                Dim l As Point = c.PointToClient(p)
+                Dim right As Boolean = e.Button = MouseButtons.Right, middle As Boolean = e.Button = MouseButtons.Middle
+                Dim m As Message = Message.Create(c.Handle, If(right, &H204, If(middle, &H207, &H201)),
+                    New IntPtr(If(right, 2, If(middle, &H10, 1))), New IntPtr(l.Y << 16 Or (l.X And &HFFFF)))
+                c.WindowTarget.OnMessage(m)
             End Sub
 
             Protected Overrides ReadOnly Property ShowWithoutActivation As Boolean
