@@ -463,11 +463,14 @@ Namespace DevExpress.XtraBars
             If kind = ViewKind.Menu Then
                 v = New ToolStripMenuItem()
                 If Not ActAsDropDown Then
-                    AddHandler v.Click,
+                    Dim run As EventHandler =
                         Sub(s, e)
                             CloseMenus(v)
                             OnLinkClicked(link)
                         End Sub
+                    AddHandler v.Click, run
+                    ' Mono raises no Click for a menu item with drop-down items: a press on it runs it.
+                    AddHandler v.MouseDown, Sub(s, e) run(s, e)
                 End If
             ElseIf ActAsDropDown Then
                 v = New ToolStripDropDownButton()
