@@ -24,8 +24,14 @@ Namespace DevExpress.XtraEditors
         Vertical
     End Enum
 
+    ''' <summary>A form in the colours of the chosen skin.</summary>
     Public Class XtraForm
         Inherits Form
+
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            DevExpress.LookAndFeel.UserLookAndFeel.Default.Apply(Me)
+            MyBase.OnLoad(e)
+        End Sub
     End Class
 
     ''' <summary>A UserControl whose Appearance is applied when it is created.</summary>

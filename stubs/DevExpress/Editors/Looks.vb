@@ -1,11 +1,12 @@
 ' Stand-in for DevExpress.LookAndFeel, DevExpress.Skins, DevExpress.UserSkins, DevExpress.XtraWaitForm
 ' and DevExpress.XtraSplashScreen (DevExpress WinForms), written from the callers in this repo on
-' plain Windows Forms. Skins only keep their names: the windows keep the system look.
+' plain Windows Forms. A skin is a few colours: the windows' back colour and the bars' colours.
+Imports DevExpress.Skins
 Imports DevExpress.Utils
 
 Namespace DevExpress.LookAndFeel
 
-    ''' <summary>The chosen skin name; StyleChanged follows its changes.</summary>
+    ''' <summary>The chosen skin name; a change colours the open windows and raises StyleChanged.</summary>
     Public Class UserLookAndFeel
         Public Shared ReadOnly Property [Default] As New UserLookAndFeel
 
@@ -20,6 +21,9 @@ Namespace DevExpress.LookAndFeel
             Set(ByVal value As String)
                 If value = m_SkinName Then Return
                 m_SkinName = value
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If TypeOf f Is DevExpress.XtraEditors.XtraForm OrElse TypeOf f Is DevExpress.XtraBars.Ribbon.RibbonForm Then Apply(f)
+                Next
                 RaiseEvent StyleChanged(Me, EventArgs.Empty)
             End Set
         End Property
@@ -27,28 +31,47 @@ Namespace DevExpress.LookAndFeel
         Public Sub SetSkinStyle(ByVal skinName As String)
             Me.SkinName = skinName
         End Sub
+
+        ''' <summary>Gives the forms within c the skin's back colour and its tool strips the bar colours (an unknown skin: the system's).</summary>
+        Friend Sub Apply(ByVal c As Control)
+            Dim skin = DevExpress.Skins.SkinManager.Default.Skins.FirstOrDefault(Function(s) s.SkinName = m_SkinName)
+            If TypeOf c Is Form Then c.BackColor = If(skin Is Nothing, Color.Empty, skin.BackColor)
+            If TypeOf c Is ToolStrip Then
+                c.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
+                c.ForeColor = If(skin Is Nothing, Color.Empty, skin.BarTextColor)
+            End If
+            For Each child As Control In c.Controls
+                Apply(child)
+            Next
+        End Sub
     End Class
 
 End Namespace
 
 Namespace DevExpress.Skins
 
+    ''' <summary>A skin: its name and colours (RGB numbers; dark bars have white text).</summary>
     Public Class SkinContainer
-        Public Sub New(ByVal skinName As String)
+        Friend Sub New(ByVal skinName As String, ByVal back As Integer, ByVal bar As Integer, ByVal darkBar As Boolean)
             Me.SkinName = skinName
+            BackColor = Color.FromArgb(255, Color.FromArgb(back))
+            BarColor = Color.FromArgb(255, Color.FromArgb(bar))
+            BarTextColor = If(darkBar, Color.White, Color.Black)
         End Sub
 
         Public ReadOnly Property SkinName As String
+        Friend ReadOnly BackColor, BarColor, BarTextColor As Color
     End Class
 
-    ''' <summary>The known skins (names only).</summary>
+    ''' <summary>The known skins.</summary>
     Public Class SkinManager
         Public Shared ReadOnly Property [Default] As New SkinManager
 
         Public ReadOnly Property Skins As New List(Of SkinContainer) From {
-            New SkinContainer("DevExpress Style"), New SkinContainer("Office 2010 Blue"),
-            New SkinContainer("Office 2010 Black"), New SkinContainer("Office 2010 Silver"),
-            New SkinContainer("Seven"), New SkinContainer("Black"), New SkinContainer("Blue")}
+            New SkinContainer("DevExpress Style", &HF0F0F0, &HDEE2E8, False), New SkinContainer("Office 2010 Blue", &HCFDDEE, &HBBCEE6, False),
+            New SkinContainer("Office 2010 Black", &HA0A0A0, &H404040, True), New SkinContainer("Office 2010 Silver", &HE9EDF1, &HD0D4DD, False),
+            New SkinContainer("Seven", &HF5F5F5, &HDBE6F4, False), New SkinContainer("Black", &H808080, &H282828, True),
+            New SkinContainer("Blue", &HC4DAFA, &HA0C4F5, False)}
 
         Public Shared Property FormSkinsEnabled As Boolean
         Public Shared Property MdiFormSkinsEnabled As Boolean
@@ -61,8 +84,8 @@ Namespace DevExpress.Skins
             MdiFormSkinsEnabled = True
         End Sub
 
-        Friend Sub Add(ByVal skinName As String)
-            If Not Skins.Any(Function(s) s.SkinName = skinName) Then Skins.Add(New SkinContainer(skinName))
+        Friend Sub Add(ByVal skin As SkinContainer)
+            If Not Skins.Any(Function(s) s.SkinName = skin.SkinName) Then Skins.Add(skin)
         End Sub
     End Class
 
@@ -70,15 +93,18 @@ End Namespace
 
 Namespace DevExpress.UserSkins
 
-    ''' <summary>Register adds the seasonal skin names the program picks by date.</summary>
+    ''' <summary>Register adds the seasonal skins the program picks by date.</summary>
     Public NotInheritable Class BonusSkins
         Private Sub New()
         End Sub
 
         Public Shared Sub Register()
-            For Each n As String In {"Xmas 2008 Blue", "Pumpkin", "Valentine", "Summer 2008", "Springtime",
-                                     "Caramel", "Coffee", "Lilian", "Money Twins", "Stardust"}
-                DevExpress.Skins.SkinManager.Default.Add(n)
+            For Each skin In {New SkinContainer("Xmas 2008 Blue", &HD7E6FA, &H4B78BE, True), New SkinContainer("Pumpkin", &HFAE1BE, &HE6822B, False),
+                              New SkinContainer("Valentine", &HFADCE6, &HDC5A82, True), New SkinContainer("Summer 2008", &HFFF5C8, &HFAC850, False),
+                              New SkinContainer("Springtime", &HE1F5D7, &H8CC86E, False), New SkinContainer("Caramel", &HF0E1C8, &HC8A06E, False),
+                              New SkinContainer("Coffee", &HE1D2BE, &H78553C, True), New SkinContainer("Lilian", &HEBE8F5, &HBEB4DC, False),
+                              New SkinContainer("Money Twins", &HDCE8F5, &H96B4D7, False), New SkinContainer("Stardust", &HC8CDD7, &H5A6478, True)}
+                DevExpress.Skins.SkinManager.Default.Add(skin)
             Next
         End Sub
     End Class

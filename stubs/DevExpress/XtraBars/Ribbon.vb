@@ -31,11 +31,22 @@ Namespace DevExpress.XtraBars.Ribbon
         Office2013
     End Enum
 
+    ''' <summary>A form, and its MDI windows as they come up, in the colours of the chosen skin.</summary>
     Public Class RibbonForm
         Inherits Form
 
         Public Property Ribbon As RibbonControl
         Public Property StatusBar As RibbonStatusBar
+
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            DevExpress.LookAndFeel.UserLookAndFeel.Default.Apply(Me)
+            MyBase.OnLoad(e)
+        End Sub
+
+        Protected Overrides Sub OnMdiChildActivate(ByVal e As EventArgs)
+            If ActiveMdiChild IsNot Nothing Then DevExpress.LookAndFeel.UserLookAndFeel.Default.Apply(ActiveMdiChild)
+            MyBase.OnMdiChildActivate(e)
+        End Sub
     End Class
 
     Public Class RibbonQuickAccessToolbar
