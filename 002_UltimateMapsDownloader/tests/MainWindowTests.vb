@@ -208,7 +208,9 @@ Public Class MainWindowTests
     Public Sub SkinPickedInGalleryIsAppliedAndKept()
         Dim before = MyAppSettings.ApplicationStyle, skin = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
         Try
+            Dim look = Ui.Run(Function() Win.BackColor)
             Ui.Run(Sub() Ui.AllControls(DropDown(Win.galSkins).OfType(Of ToolStripControlHost)().First().Control).OfType(Of Button)().First(Function(b) b.Text = "Coffee").PerformClick())
+            Assert.NotEqual(look, Ui.Run(Function() Win.BackColor))
             Assert.Equal("Coffee", MyAppSettings.ApplicationStyle)
             Assert.Equal("Coffee", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
         Finally

@@ -31,6 +31,8 @@ Public Class MapItemsTests
             Assert.Null(Hint(map))
             Mouse(map, m.Position, MouseButtons.None, -16)
             Assert.StartsWith("France" & vbCrLf & m.MarkerDescription, Hint(map))
+            ' The hint goes by itself, leaving the map free for the pointer.
+            Ui.WaitFor(Function() Hint(map) Is Nothing, 10)
         Finally
             Close(map)
         End Try
@@ -278,8 +280,17 @@ Public Class MapItemsTests
             Dim route = Ui.Run(Function() map.UmdProject.Routes.Routes.Single())
             Ui.Run(Sub() map.UmdProject.CurrentMarker.Position = Cairo)
             Mouse(map, route.Points(5), MouseButtons.Right)
-            Ui.Run(Sub() map.popMenuRoute.HidePopup())
-            Ui.Click(map.RibbonControl1, "FSQR_GetNearbyLocations")
+            ' Foursquare > Get Nearby Venues of the route's menu, pressed and released as the mouse does
+            Ui.Run(Sub()
+                       Dim strip = CType(GetType(PopupControl).GetField("m_Menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(map.popMenuRoute), ContextMenuStrip)
+                       Dim sub4sq = strip.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "Foursquare")
+                       sub4sq.ShowDropDown()
+                       Dim item = sub4sq.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "Get Nearby Venues")
+                       For Each s In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+                           Dim e As New MouseEventArgs(If(s = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, item.Bounds.X + 5, item.Bounds.Y + 5, 0)
+                           GetType(ToolStrip).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item.Owner, {e})
+                       Next
+                   End Sub)
             Dim names = Ui.Run(Function() Venues(map))
             Assert.Contains("Eiffel Tower", names)
             Assert.Contains("Musée du Louvre", names)
