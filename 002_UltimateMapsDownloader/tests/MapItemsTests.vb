@@ -285,17 +285,19 @@ Public Class MapItemsTests
             Dim route = Ui.Run(Function() map.UmdProject.Routes.Routes.Single())
             Ui.Run(Sub() map.UmdProject.CurrentMarker.Position = Cairo)
             Mouse(map, route.Points(5), MouseButtons.Right)
-            ' Foursquare > Get Nearby Venues of the route's menu, pressed and released as the mouse does
+            ' Foursquare > Get Nearby Venues of the route's menu: its gallery opens as the pointer rests
+            ' on the item, beside it, so that the item can be clicked
+            Dim covered As Boolean
             Ui.Run(Sub()
                        Dim strip = CType(GetType(PopupControl).GetField("m_Menu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(map.popMenuRoute), ContextMenuStrip)
                        Dim sub4sq = strip.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "Foursquare")
                        sub4sq.ShowDropDown()
                        Dim item = sub4sq.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "Get Nearby Venues")
-                       For Each s In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-                           Dim e As New MouseEventArgs(If(s = "OnMouseMove", MouseButtons.None, MouseButtons.Left), 1, item.Bounds.X + 5, item.Bounds.Y + 5, 0)
-                           GetType(ToolStrip).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item.Owner, {e})
-                       Next
+                       item.ShowDropDown()
+                       covered = item.DropDown.Bounds.IntersectsWith(item.Owner.RectangleToScreen(item.Bounds))
+                       item.PerformClick()
                    End Sub)
+            Assert.False(covered)
             Dim names = Ui.Run(Function() Venues(map))
             Assert.Contains("Eiffel Tower", names)
             Assert.Contains("Musée du Louvre", names)

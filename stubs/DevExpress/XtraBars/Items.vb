@@ -463,14 +463,18 @@ Namespace DevExpress.XtraBars
             If kind = ViewKind.Menu Then
                 v = New ToolStripMenuItem()
                 If Not ActAsDropDown Then
-                    Dim run As EventHandler =
+                    AddHandler v.Click,
                         Sub(s, e)
                             CloseMenus(v)
                             OnLinkClicked(link)
                         End Sub
-                    AddHandler v.Click, run
-                    ' Mono raises no Click for a menu item with drop-down items: a press on it runs it.
-                    AddHandler v.MouseDown, Sub(s, e) run(s, e)
+                    ' Mono moves a drop-down that does not fit on the right over the item, where it
+                    ' takes the item's click: as in the real menu, it opens on the left instead.
+                    AddHandler v.DropDown.Opened,
+                        Sub(s, e)
+                            Dim item As Rectangle = v.Owner.RectangleToScreen(v.Bounds)
+                            If v.DropDown.Bounds.IntersectsWith(item) Then v.DropDown.Left = item.Left - v.DropDown.Width
+                        End Sub
                 End If
             ElseIf ActAsDropDown Then
                 v = New ToolStripDropDownButton()
