@@ -208,9 +208,12 @@ Public Class MainWindowTests
     Public Sub SkinPickedInGalleryIsAppliedAndKept()
         Dim before = MyAppSettings.ApplicationStyle, skin = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
         Try
-            Dim look = Ui.Run(Function() Win.BackColor)
+            Dim look = Ui.Run(Function() {Win.BackColor, Win.RibbonStatusBar1.BackColor})
             Ui.Run(Sub() Ui.AllControls(DropDown(Win.galSkins).OfType(Of ToolStripControlHost)().First().Control).OfType(Of Button)().First(Function(b) b.Text = "Coffee").PerformClick())
-            Assert.NotEqual(look, Ui.Run(Function() Win.BackColor))
+            ' The window and its bars take the skin's colours
+            Dim skinned = Ui.Run(Function() {Win.BackColor, Win.RibbonStatusBar1.BackColor})
+            Assert.NotEqual(look(0), skinned(0))
+            Assert.NotEqual(look(1), skinned(1))
             Assert.Equal("Coffee", MyAppSettings.ApplicationStyle)
             Assert.Equal("Coffee", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
         Finally

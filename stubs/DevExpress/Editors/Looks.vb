@@ -35,15 +35,30 @@ Namespace DevExpress.LookAndFeel
         ''' <summary>Gives the forms within c the skin's back colour and its tool strips the bar colours (an unknown skin: the system's).</summary>
         Friend Sub Apply(ByVal c As Control)
             Dim skin = DevExpress.Skins.SkinManager.Default.Skins.FirstOrDefault(Function(s) s.SkinName = m_SkinName)
-            If TypeOf c Is Form Then c.BackColor = If(skin Is Nothing, Color.Empty, skin.BackColor)
-            If TypeOf c Is ToolStrip Then
-                c.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
-                c.ForeColor = If(skin Is Nothing, Color.Empty, skin.BarTextColor)
+            If TypeOf c Is Form OrElse TypeOf c Is TabPage Then c.BackColor = If(skin Is Nothing, Color.Empty, skin.BackColor)
+            Dim bar As ToolStrip = TryCast(c, ToolStrip)
+            If bar IsNot Nothing Then
+                ' ToolStrip's own BackColor and ForeColor (Mono hides Control's) are the ones it paints with
+                bar.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
+                bar.ForeColor = If(skin Is Nothing, Color.Empty, skin.BarTextColor)
+                If skin Is Nothing Then bar.RenderMode = ToolStripRenderMode.ManagerRenderMode Else bar.Renderer = New BarRenderer
+                bar.Invalidate()
             End If
             For Each child As Control In c.Controls
                 Apply(child)
             Next
         End Sub
+
+        ''' <summary>Paints a bar in its own back colour (Mono's renderers keep theirs).</summary>
+        Private Class BarRenderer
+            Inherits ToolStripSystemRenderer
+
+            Protected Overrides Sub OnRenderToolStripBackground(ByVal e As ToolStripRenderEventArgs)
+                Using b As New SolidBrush(e.ToolStrip.BackColor)
+                    e.Graphics.FillRectangle(b, e.AffectedBounds)
+                End Using
+            End Sub
+        End Class
     End Class
 
 End Namespace
