@@ -29,6 +29,8 @@ Public Class MapItemsTests
             Mouse(map, m.Position, MouseButtons.None, -16)
             Mouse(map, Cairo)
             Assert.Null(Hint(map))
+            ' The pointer's own moves reach the map after ours: they are let through before hovering again
+            Ui.Pump()
             Mouse(map, m.Position, MouseButtons.None, -16)
             Assert.StartsWith("France" & vbCrLf & m.MarkerDescription, Hint(map))
             ' The hint goes by itself, leaving the map free for the pointer.
