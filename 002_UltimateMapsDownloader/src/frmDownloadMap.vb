@@ -602,8 +602,10 @@ Public Class frmDownloadMap
                                     ' block: its top left and the outer corner of the whole block,
                                     ' as large as the saved canvas also at the matrix's edges. They
                                     ' are used for the large tile's world file.
-                                    If iLargeCellX = 0 And iLargeCellY = 0 Then pLTLarge = pLT_Tile
-                                    If iLargeCellX = 0 And iLargeCellY = 0 Then pRBLarge = MapType.Projection.FromPixelToLatLng(New GPoint(pixStart.X + MapType.Projection.TileSize.Width * iLargeTileMultiplyer, pixStart.Y + MapType.Projection.TileSize.Height * iLargeTileMultiplyer), Zoom)
+                                    If iLargeCellX = 0 And iLargeCellY = 0 Then
+                                        pLTLarge = pLT_Tile
+                                        pRBLarge = MapType.Projection.FromPixelToLatLng(New GPoint(pixStart.X + MapType.Projection.TileSize.Width * iLargeTileMultiplyer, pixStart.Y + MapType.Projection.TileSize.Height * iLargeTileMultiplyer), Zoom)
+                                    End If
                                 End If
                             Catch ex As Exception
 

@@ -34,20 +34,25 @@ Namespace DevExpress.LookAndFeel
 
         ''' <summary>Gives the forms within c the skin's back colour and its tool strips the bar colours (an unknown skin: the system's).</summary>
         Friend Sub Apply(ByVal c As Control)
-            Dim skin = DevExpress.Skins.SkinManager.Default.Skins.FirstOrDefault(Function(s) s.SkinName = m_SkinName)
+            Apply(c, DevExpress.Skins.SkinManager.Default.Skins.FirstOrDefault(Function(s) s.SkinName = m_SkinName))
+        End Sub
+
+        Private Shared Sub Apply(ByVal c As Control, ByVal skin As DevExpress.Skins.SkinContainer)
             If TypeOf c Is Form OrElse TypeOf c Is TabPage Then c.BackColor = If(skin Is Nothing, Color.Empty, skin.BackColor)
             Dim bar As ToolStrip = TryCast(c, ToolStrip)
             If bar IsNot Nothing Then
                 ' ToolStrip's own BackColor and ForeColor (Mono hides Control's) are the ones it paints with
                 bar.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
                 bar.ForeColor = If(skin Is Nothing, Color.Empty, skin.BarTextColor)
-                If skin Is Nothing Then bar.RenderMode = ToolStripRenderMode.ManagerRenderMode Else bar.Renderer = New BarRenderer
+                If skin Is Nothing Then bar.RenderMode = ToolStripRenderMode.ManagerRenderMode Else bar.Renderer = m_BarRenderer
                 bar.Invalidate()
             End If
             For Each child As Control In c.Controls
-                Apply(child)
+                Apply(child, skin)
             Next
         End Sub
+
+        Private Shared ReadOnly m_BarRenderer As New BarRenderer
 
         ''' <summary>Paints a bar in its own back colour (Mono's renderers keep theirs).</summary>
         Private Class BarRenderer
