@@ -204,10 +204,24 @@ Public Class MainWindowTests
         Assert.Equal(Docking.DockVisibility.Hidden, Win.DockPanel1.Visibility)
     End Sub
 
+    ''' <summary>Dark pixels of the bar item as its bar draws it (its art is a lighter grey)</summary>
+    Private Shared Function DarkPixels(ByVal item As BarItem) As Integer
+        Return Ui.Run(Function()
+                          Dim v = Ui.AllControls(Win).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Name = item.Name)
+                          Using bmp As New Bitmap(v.Owner.Width, v.Owner.Height)
+                              v.Owner.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+                              Return Aggregate x In Enumerable.Range(v.Bounds.Left, v.Bounds.Width) Into Sum(Enumerable.Range(v.Bounds.Top, v.Bounds.Height).Count(Function(y) bmp.GetPixel(x, y).GetBrightness() < 0.3))
+                          End Using
+                      End Function)
+    End Function
+
     <Fact>
     Public Sub SkinPickedInGalleryIsAppliedAndKept()
         Dim before = MyAppSettings.ApplicationStyle, skin = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
         Try
+            ' The default skin keeps the system's look: captions in the ribbon and the status bar show
+            Assert.InRange(DarkPixels(Win.btnRegister), 10, Integer.MaxValue)
+            Assert.InRange(DarkPixels(Win.lblStatusBarText), 10, Integer.MaxValue)
             Dim look = Ui.Run(Function() {Win.BackColor, Win.RibbonStatusBar1.BackColor})
             Ui.Run(Sub() Ui.AllControls(DropDown(Win.galSkins).OfType(Of ToolStripControlHost)().First().Control).OfType(Of Button)().First(Function(b) b.Text = "Coffee").PerformClick())
             ' The window and its bars take the skin's colours

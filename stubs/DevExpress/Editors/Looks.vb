@@ -43,7 +43,7 @@ Namespace DevExpress.LookAndFeel
             If bar IsNot Nothing Then
                 ' ToolStrip's own BackColor and ForeColor (Mono hides Control's) are the ones it paints with
                 bar.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
-                bar.ForeColor = If(skin Is Nothing, Color.Empty, skin.BarTextColor)
+                bar.ForeColor = If(skin Is Nothing, Control.DefaultForeColor, skin.BarTextColor)
                 If skin Is Nothing Then bar.RenderMode = ToolStripRenderMode.ManagerRenderMode Else bar.Renderer = m_BarRenderer
                 bar.Invalidate()
             End If
