@@ -18,9 +18,14 @@ Public Class MainWindowTests
         Return Ui.Run(Function() Win.MdiChildren.OfType(Of frmMap)().ToList())
     End Function
 
+    ''' <summary>The tool strip item that shows the ribbon item in the main window</summary>
+    Private Shared Function View(ByVal item As BarItem) As ToolStripItem
+        Return Ui.AllControls(Win).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Name = item.Name)
+    End Function
+
     ''' <summary>Opens the drop-down of a ribbon item as a click on it does; gives its entries</summary>
     Private Shared Function DropDown(ByVal item As BarItem) As ToolStripItemCollection
-        Dim v = Ui.AllControls(Win).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.OfType(Of ToolStripDropDownItem)()).First(Function(i) i.Name = item.Name)
+        Dim v = DirectCast(View(item), ToolStripDropDownItem)
         v.ShowDropDown()
         Return v.DropDownItems
     End Function
@@ -207,7 +212,7 @@ Public Class MainWindowTests
     ''' <summary>Dark pixels of the bar item as its bar draws it (its art is a lighter grey)</summary>
     Private Shared Function DarkPixels(ByVal item As BarItem) As Integer
         Return Ui.Run(Function()
-                          Dim v = Ui.AllControls(Win).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Name = item.Name)
+                          Dim v = View(item)
                           Using bmp As New Bitmap(v.Owner.Width, v.Owner.Height)
                               v.Owner.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
                               Return Aggregate x In Enumerable.Range(v.Bounds.Left, v.Bounds.Width) Into Sum(Enumerable.Range(v.Bounds.Top, v.Bounds.Height).Count(Function(y) bmp.GetPixel(x, y).GetBrightness() < 0.3))
