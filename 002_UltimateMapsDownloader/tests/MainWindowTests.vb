@@ -227,6 +227,11 @@ Public Class MainWindowTests
             ' The default skin keeps the system's look: captions in the ribbon and the status bar show
             Assert.InRange(DarkPixels(Win.btnRegister), 10, Integer.MaxValue)
             Assert.InRange(DarkPixels(Win.lblStatusBarText), 10, Integer.MaxValue)
+            ' A fixed-width status item shows only what fits: a long latitude leaves the longitude as it was
+            Ui.Run(Sub() Win.Staus_SetMouseLocation(New GMap.NET.PointLatLng(-2, -17.4)))
+            Dim lng = DarkPixels(Win.lblLng)
+            Ui.Run(Sub() Win.Staus_SetMouseLocation(New GMap.NET.PointLatLng(-22.268764091919123, -17.4)))
+            Assert.Equal(lng, DarkPixels(Win.lblLng))
             Dim look = Ui.Run(Function() {Win.BackColor, Win.RibbonStatusBar1.BackColor})
             Ui.Run(Sub() Ui.AllControls(DropDown(Win.galSkins).OfType(Of ToolStripControlHost)().First().Control).OfType(Of Button)().First(Function(b) b.Text = "Coffee").PerformClick())
             ' The window and its bars take the skin's colours

@@ -44,7 +44,7 @@ Namespace DevExpress.LookAndFeel
                 ' ToolStrip's own BackColor and ForeColor (Mono hides Control's) are the ones it paints with
                 bar.BackColor = If(skin Is Nothing, Color.Empty, skin.BarColor)
                 bar.ForeColor = If(skin Is Nothing, Control.DefaultForeColor, skin.BarTextColor)
-                If skin Is Nothing Then bar.RenderMode = ToolStripRenderMode.ManagerRenderMode Else bar.Renderer = m_BarRenderer
+                bar.Renderer = m_BarRenderer
                 bar.Invalidate()
             End If
             For Each child As Control In c.Controls
@@ -54,9 +54,16 @@ Namespace DevExpress.LookAndFeel
 
         Private Shared ReadOnly m_BarRenderer As New BarRenderer
 
-        ''' <summary>Paints a bar in its own back colour (Mono's renderers keep theirs).</summary>
+        ''' <summary>Paints a bar in its own back colour (Mono's renderers keep theirs) and each item's text within the item.</summary>
         Private Class BarRenderer
             Inherits ToolStripSystemRenderer
+
+            Protected Overrides Sub OnRenderItemText(ByVal e As ToolStripItemTextRenderEventArgs)
+                Dim state = e.Graphics.Save()
+                e.Graphics.IntersectClip(New Rectangle(Point.Empty, e.Item.Size))
+                MyBase.OnRenderItemText(e)
+                e.Graphics.Restore(state)
+            End Sub
 
             Protected Overrides Sub OnRenderToolStripBackground(ByVal e As ToolStripRenderEventArgs)
                 Using b As New SolidBrush(e.ToolStrip.BackColor)
