@@ -47,7 +47,7 @@ static class Program
         PrintItems("UsersTodos", Response(fs.UsersTodos())["todos"], "tip");
         PrintItems("UsersCheckins", Response(fs.UsersCheckins())["checkins"], "venue");
 
-        var tip = Response(fs.MarkToDo((string)added["id"]))["tip"];
+        var tip = (Dictionary<string, object>)Response(fs.MarkToDo((string)added["id"]))["todo"]["tip"];
         Console.WriteLine("MarkToDo({0}): \"{1}\" url {2}", added["id"], tip["text"], tip["url"]);
     }
 

@@ -251,7 +251,7 @@ namespace AlreLor.FoursquareNET
 
             lRequest = new RestRequest
             {
-                Path = "users/tips/add"
+                Path = "tips/add"
             };
 
             lRequest.AddParameter("oauth_token", this.OathToken);
@@ -268,7 +268,7 @@ namespace AlreLor.FoursquareNET
         }
 
         /// <summary>
-        /// Despite the name, this only requests the tip with this id; tipId is joined to the path
+        /// Marks the tip with this id as a to-do of the token's user; tipId is joined to the path
         /// without escaping.
         /// </summary>
         public string MarkToDo(string tipId)
@@ -283,7 +283,8 @@ namespace AlreLor.FoursquareNET
 
             lRequest = new RestRequest
             {
-                Path = "tips/" + tipId
+                Path = "tips/" + tipId + "/marktodo",
+                Method = Hammock.Web.WebMethod.Post
             };
 
             lRequest.AddParameter("oauth_token", this.OathToken);

@@ -151,9 +151,9 @@ public class FourSquareApiTests
         string text = "Test tip " + Guid.NewGuid();
         var tip = (Dictionary<string, object>)At(Json(fs.AddTip(EiffelTower, text, "http://example.com/t")), "response", "tip");
         Assert.Contains(Items(fs.UsersTips(), "tips"), t => (string)t["text"] == text);
-        var again = Json(fs.MarkToDo((string)tip["id"]));
-        Assert.Equal(text, At(again, "response", "tip", "text"));
-        Assert.Equal("http://example.com/t", At(again, "response", "tip", "url"));
+        var todo = Json(fs.MarkToDo((string)tip["id"]));
+        Assert.Equal("http://example.com/t", At(todo, "response", "todo", "tip", "url"));
+        Assert.Contains(Items(fs.UsersTodos(), "todos"), t => (string)At(t, "tip", "text") == text);
     }
 
     [Fact]
@@ -199,7 +199,7 @@ public class FourSquareApiTests
     public void AddTip_PostsItsFields_WithUrlOnlyWhenGiven()
     {
         string with = Sent(() => fs.AddTip(EiffelTower, "Nice view", "http://example.com/v"));
-        Assert.StartsWith("POST /v2/users/tips/add?oauth_token=test-token|", with);
+        Assert.StartsWith("POST /v2/tips/add?oauth_token=test-token|", with);
         Assert.EndsWith("|venueId=" + EiffelTower + "&text=Nice%20view&url=http%3A%2F%2Fexample.com%2Fv", with);
         Assert.DoesNotContain("url=", Sent(() => fs.AddTip(EiffelTower, "Nice view")));
         Assert.DoesNotContain("url=", Sent(() => fs.AddTip(EiffelTower, "Nice view", "")));

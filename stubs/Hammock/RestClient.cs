@@ -7,6 +7,11 @@ using System.IO;
 using System.Net;
 using System.Text;
 
+namespace Hammock.Web
+{
+    public enum WebMethod { Get, Post }
+}
+
 namespace Hammock
 {
     public class RestRequest
@@ -15,6 +20,9 @@ namespace Hammock
         internal readonly List<KeyValuePair<string, string>> Fields = new List<KeyValuePair<string, string>>();
 
         public string Path { get; set; }
+
+        /// <summary>Get unless set; a request with fields is sent as a POST anyway.</summary>
+        public Hammock.Web.WebMethod Method { get; set; }
 
         /// <summary>Query-string parameter.</summary>
         public void AddParameter(string name, string value)
@@ -49,7 +57,7 @@ namespace Hammock
             if (request.Parameters.Count > 0) url += (url.Contains("?") ? "&" : "?") + Encode(request.Parameters);
 
             var web = (HttpWebRequest)WebRequest.Create(url);
-            if (request.Fields.Count > 0)
+            if (request.Fields.Count > 0 || request.Method == Hammock.Web.WebMethod.Post)
             {
                 byte[] body = Encoding.UTF8.GetBytes(Encode(request.Fields));
                 web.Method = "POST";

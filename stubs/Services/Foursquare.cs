@@ -1,6 +1,6 @@
 // Stand-in for the Foursquare v2 API (part of stubs/Services): venues, categories, tips and the
-// token owner's data come from data/foursquare.json; tips added through users/tips/add are kept in
-// memory. Replies have the v2 shape {meta, response}; category icons are drawn here.
+// token owner's data come from data/foursquare.json; tips added through tips/add and to-dos marked through
+// tips/ID/marktodo are kept in memory. Replies have the v2 shape {meta, response}; category icons are drawn here.
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
@@ -81,14 +81,19 @@ namespace Services
                     case "users/self/tips":
                         return Obj("tips", Items(data.tips.Where(t => t.userId == self.id).OrderByDescending(t => t.createdAt).Select(t => TipObj(t, prefix, false))));
                     case "users/self/todos":
-                        return Obj("todos", Items(Todos(q["sort"]).Select(d => Obj("id", "todo" + d.tipId, "createdAt", d.createdAt, "tip", TipObj(FindTip(d.tipId), prefix, true)))));
+                        return Obj("todos", Items(Todos(q["sort"]).Select(d => TodoObj(d, prefix))));
                     case "users/self/checkins":
                         return Obj("checkins", Items(data.checkins.OrderByDescending(c => c.createdAt).Select(c =>
                             Obj("id", c.id, "createdAt", c.createdAt, "type", "checkin", "shout", c.shout, "venue", VenueObj(FindVenue(c.venueId), prefix, null)))));
-                    case "users/tips/add":
-                        return Obj("tip", TipObj(AddTip(ctx, self), prefix, true));
                 }
                 return null;
+            }
+            if (path == "tips/add" || (path.StartsWith("tips/") && path.EndsWith("/marktodo")))
+            {
+                if (string.IsNullOrEmpty(q["oauth_token"])) throw new ParamError(401, "invalid_auth", "OAuth token invalid or revoked.");
+                if (ctx.Request.HttpMethod != "POST") throw new ParamError(405, "other", "This endpoint requires POST");
+                if (path == "tips/add") return Obj("tip", TipObj(AddTip(ctx, data.users[0]), prefix, true));
+                return Obj("todo", TodoObj(MarkToDo(path.Substring(5, path.Length - 14)), prefix));
             }
             if (path.StartsWith("tips/") && path.IndexOf('/', 5) < 0)
             {
@@ -159,7 +164,6 @@ namespace Services
 
         static TipData AddTip(HttpListenerContext ctx, UserData self)
         {
-            if (ctx.Request.HttpMethod != "POST") throw new ParamError(405, "other", "This endpoint requires POST");
             NameValueCollection form = Form(ctx.Request);
             string venueId = form["venueId"], text = form["text"], url = form["url"];
             if (string.IsNullOrEmpty(venueId)) throw new ParamError(400, "param_error", "Must provide parameter venueId");
@@ -178,7 +182,24 @@ namespace Services
             return tip;
         }
 
+        static TodoData MarkToDo(string tipId)
+        {
+            TipData tip = FindTip(tipId);
+            if (tip == null) throw new ParamError(400, "param_error", "Value " + tipId + " is invalid for tip id");
+            TodoData todo = data.todos.FirstOrDefault(d => d.tipId == tipId);
+            if (todo != null) return todo;
+            todo = new TodoData { tipId = tipId, createdAt = (int)DateTimeOffset.UtcNow.ToUnixTimeSeconds() };
+            data.todos.Add(todo);
+            tip.todo++;
+            return todo;
+        }
+
         // ---- reply objects in the v2 shape ----
+
+        static Dictionary<string, object> TodoObj(TodoData d, string prefix)
+        {
+            return Obj("id", "todo" + d.tipId, "createdAt", d.createdAt, "tip", TipObj(FindTip(d.tipId), prefix, true));
+        }
 
         static Dictionary<string, object> VenueObj(VenueData v, string prefix, double[] ll)
         {
