@@ -349,7 +349,7 @@ Public Class Helpers
 	Public Shared Sub ShowError(ErrorMessage As String, Optional Header As String = "An error has occurred (Ultimate Maps Downloader)")
 		Dim parentForm As Form = Nothing
 		If Form.ActiveForm IsNot Nothing Then
-			parentForm = MyAppForms.MainForm
+			parentForm = Form.ActiveForm
 		ElseIf MyAppForms.MainForm IsNot Nothing Then
 			parentForm = MyAppForms.MainForm
 		End If
@@ -359,7 +359,7 @@ Public Class Helpers
 	Public Shared Sub ShowInfo(Message As String, Optional Header As String = "Ultimate Maps Downloader")
 		Dim parentForm As Form = Nothing
 		If Form.ActiveForm IsNot Nothing Then
-			parentForm = MyAppForms.MainForm
+			parentForm = Form.ActiveForm
 		ElseIf MyAppForms.MainForm IsNot Nothing Then
 			parentForm = MyAppForms.MainForm
 		End If
@@ -368,7 +368,7 @@ Public Class Helpers
 	Public Shared Sub ShowWarning(Message As String, Optional Header As String = "Ultimate Maps Downloader")
 		Dim parentForm As Form = Nothing
 		If Form.ActiveForm IsNot Nothing Then
-			parentForm = MyAppForms.MainForm
+			parentForm = Form.ActiveForm
 		ElseIf MyAppForms.MainForm IsNot Nothing Then
 			parentForm = MyAppForms.MainForm
 		End If
@@ -378,7 +378,7 @@ Public Class Helpers
 	Public Shared Function ShowConfirm(Message As String, Optional Header As String = "Ultimate Maps Downloader") As Boolean
 		Dim parentForm As Form = Nothing
 		If Form.ActiveForm IsNot Nothing Then
-			parentForm = MyAppForms.MainForm
+			parentForm = Form.ActiveForm
 		ElseIf MyAppForms.MainForm IsNot Nothing Then
 			parentForm = MyAppForms.MainForm
 		End If

@@ -106,8 +106,8 @@ Module Main
 				'Christmas
 				fromDate = Date.Today()
 				toDate = Date.Today()
-				fromDate = New Date(d.Year, 12, 23)
-				toDate = New Date(d.Year + 1, 1, 7)
+				fromDate = New Date(If(d.Month = 1, d.Year - 1, d.Year), 12, 23)
+				toDate = New Date(fromDate.Year + 1, 1, 7)
 				If d >= fromDate AndAlso d <= toDate Then
 					DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName = "Xmas 2008 Blue"
 					Exit Try

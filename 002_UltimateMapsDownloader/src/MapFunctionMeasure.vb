@@ -187,6 +187,7 @@ Public Class MapFunctionMeasure
             For Each p As Point In previousPoints
                 g.FillRectangle(brush, New Rectangle(p.X - 2, p.Y - 2, 4, 4))
             Next
+            areaPath.Dispose()
         End If
 
         If _Coordinates IsNot Nothing Then
@@ -365,13 +366,14 @@ Public Class MapFunctionMeasure
 
     Private Sub MeasureDialogMeasureModeChanged(ByVal sender As Object, ByVal e As EventArgs)
         ' Changing mode drops all finished parts. A missing point list stays missing until the
-        ' first click creates it.
+        ' first click creates it. The lengths and the dialog's values are cleared with them.
         _previousParts.Clear()
         _areaMode = _measureDialog.MeasureMode = Enums.MeasureMode.Area
 
         If _Coordinates IsNot Nothing Then
             _Coordinates = New List(Of PointLatLng)
         End If
+        MeasureDialog_MeasurementsCleared(sender, e)
 
         _map.Invalidate()
     End Sub

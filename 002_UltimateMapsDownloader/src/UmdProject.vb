@@ -263,7 +263,7 @@ Public Class UmdProject
                 Dim p As New PointLatLng(Convert.ToDouble(decimal.Parse(eMarker.GetAttribute("Lat"), nfi)), Convert.ToDouble(decimal.Parse(eMarker.GetAttribute("Lng"), nfi)))
                 Dim marker As New UmdMarker(p)
                 marker.ToolTipMode = MarkerTooltipMode.Never
-                marker.ToolTipText = eMarker.GetAttribute("Text")
+                marker.ToolTipText = eMarker.GetAttribute("Text").Replace("&vbTab;", vbTab)
                 marker.Category = eMarker.GetAttribute("POI")
                 marker.MarkerName = eMarker.GetAttribute("Name")
                 marker.URL = eMarker.GetAttribute("URL")
@@ -328,8 +328,8 @@ Public Class UmdProject
             If ShowConfirm("Do you want to clear previous route?", "Ultimate Maps Downloader") Then
                 Routes.Routes.Clear()
                 Routes.Markers.Clear()
-                m_RouteStart = Nothing
             End If
+            m_RouteStart = Nothing
         End If
         m_RouteEnd = Nothing
         If m_RouteStart Is Nothing Then
@@ -347,6 +347,7 @@ Public Class UmdProject
         If m_RouteStart Is Nothing Then
             'This is the first point
             SetRouteStart(position)
+            Return True
         Else
             Dim p1 As GMap.NET.PointLatLng
             If m_RouteEnd Is Nothing Then
@@ -377,6 +378,7 @@ Public Class UmdProject
                 m_RouteEnd = marker2
 
                 m_RouteEnd.Position = route.To
+                Return True
             Else
                 ShowWarning("We're sorry: we're unable to generate this route. We found no results for the locations you provided.", "Ultimate Maps Downloader")
             End If

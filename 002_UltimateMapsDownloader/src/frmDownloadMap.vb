@@ -309,7 +309,7 @@ Public Class frmDownloadMap
                                 m_MapProvider.OnInitialized()
                             End If
 
-                            If iCurrentZoomLevel > iMaxZoom Then
+                            If iCurrentZoomLevel + 1 > iMaxZoom Then
                                 If Not bMaxZoomWarning Then
                                     If Not Helpers.ShowConfirm(String.Format("Warning: Maximum zoom of map type {0} is {1}. Your selected zoom is {2}. Do you still want to try to downloading map with zoom {2}?", _
                                                                              EnumDescriptionAttribute.GetEnumDescription(Helpers.GmapMapProvider2UmdMapType(m_MapProvider)), iMaxZoom, iCurrentZoomLevel + 1), "Ultimate Maps Downloader") Then
@@ -749,7 +749,7 @@ Public Class frmDownloadMap
                         If chkCreateEsriJgwFile.Checked Then
                             CreateEsriWorldFile(sFileName, pLTLarge, pRBLarge, bmpMaxSizeImage.Size)
                         End If
-                        bmpMaxSizeImage.Dispose() : bmpMaxSizeImage = Nothing
+                        oGrMaaxSize.Dispose() : bmpMaxSizeImage.Dispose() : bmpMaxSizeImage = Nothing
                         sbCoordinatesTextFile.Append(sFileName.Substring(sFileName.LastIndexOf("\") + 1))
                         sbCoordinatesTextFile.Append(Chr(9))
                         sbCoordinatesTextFile.Append(pLTLarge.Lat)
@@ -789,7 +789,7 @@ Public Class frmDownloadMap
             If chkCreateEsriJgwFile.Checked Then
                 CreateEsriWorldFile(sFileName, pLT, pRB, bmpResult.Size)
             End If
-            bmpResult.Dispose()
+            oGr.Dispose() : bmpResult.Dispose()
             sbCoordinatesTextFile.Append(sFileName.Substring(sFileName.LastIndexOf("\") + 1))
             sbCoordinatesTextFile.Append(Chr(9))
             sbCoordinatesTextFile.Append(pLT.Lat)

@@ -221,7 +221,8 @@ Public Class frmMain
         frm.MinimizeBox = False
         frm.MaximizeBox = False
         frm.ShowInTaskbar = False
-        Return frm.ShowDialog()
+        OpenDialogForm = frm.ShowDialog()
+        frm.Dispose()
     End Function
 
 #End Region

@@ -589,6 +589,9 @@ Public Class frmMap
       ' Only right-clicks on empty map open the location menu. Markers and routes have their own
       ' click handlers.
       If e.Button = Windows.Forms.MouseButtons.Right AndAlso Not GMap1.IsMouseOverMarker AndAlso Not GMap1.IsMouseOverRoute Then
+        ' The location menu acts on this location, not on a marker or route whose menu was dismissed.
+        m_markerRightClick = Nothing
+        m_routeRightClick = Nothing
         UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
         popmenuLocation.ShowPopup(Windows.Forms.Cursor.Position)
       End If
@@ -602,6 +605,8 @@ Public Class frmMap
       If Measure.IsActive Then
         Measure.OnMouseUp(e.Location, True)
       Else
+        m_markerRightClick = Nothing
+        m_routeRightClick = Nothing
         UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
         popmenuLocation.ShowPopup(Windows.Forms.Cursor.Position)
       End If
@@ -760,6 +765,8 @@ Public Class frmMap
           ShowMarkerInfo(item, False, False)
         End If
       ElseIf item Is UmdProject.CurrentMarker And e.Button = Windows.Forms.MouseButtons.Right Then
+        m_markerRightClick = Nothing
+        m_routeRightClick = Nothing
         UmdProject.CurrentMarker.Position = GMap1.FromLocalToLatLng(e.X, e.Y)
         popmenuLocation.ShowPopup(Windows.Forms.Cursor.Position)
       End If
@@ -1257,6 +1264,7 @@ Public Class frmMap
 
     SyncLock Me
       ' Create a PrintingSystem component.
+      If m_PrintImage IsNot Nothing Then m_PrintImage.Dispose()
       m_PrintImage = Nothing
       Dim CurrentPrintingSystem As New DevExpress.XtraPrinting.PrintingSystem()
       CurrentPrintingSystem.Document.Name = Me.Text.ReplaceAll(System.IO.Path.GetInvalidFileNameChars, " ")
@@ -1335,6 +1343,9 @@ Public Class frmMap
         Finally
         End Try
       End If
+      compositeLink.Dispose()
+      _3link.Dispose()
+      CurrentPrintingSystem.Dispose()
     End SyncLock
   End Sub
 

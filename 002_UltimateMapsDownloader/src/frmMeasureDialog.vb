@@ -69,9 +69,9 @@ Public Class frmMeasureDialog
         Set(ByVal value As Double)
             _distance = value
             If _measureMode = MeasureMode.Distance Then
-                ' The format has no 0 placeholder, so fractions are rounded away and a value that
-                ' rounds to zero shows an empty label.
-                lblPartialValue.Text = (_distance * _distIntoMeters).ToString("#, ###")
+                ' Fractions are shown to four places, so a short length in a large unit (kilometers,
+                ' decimal degrees) does not round away to nothing.
+                lblPartialValue.Text = (_distance * _distIntoMeters).ToString("#,##0.####")
             End If
         End Set
     End Property
@@ -89,7 +89,7 @@ Public Class frmMeasureDialog
         Set(ByVal value As Double)
             _totalDistance = value
             If _measureMode = MeasureMode.Distance Then
-                lblTotalValue.Text = (_totalDistance * _distIntoMeters).ToString("#, ###")
+                lblTotalValue.Text = (_totalDistance * _distIntoMeters).ToString("#,##0.####")
             End If
         End Set
     End Property
@@ -105,7 +105,7 @@ Public Class frmMeasureDialog
         End Get
         Set(ByVal value As Double)
             _currentArea = value
-            lblTotalArea.Text = (_currentArea * _areaIntoSquareMeters).ToString("#, ###")
+            lblTotalArea.Text = (_currentArea * _areaIntoSquareMeters).ToString("#,##0.####")
         End Set
     End Property
 

@@ -35,6 +35,13 @@ Public Class MapItemsTests
             Assert.StartsWith("France" & vbCrLf & m.MarkerDescription, Hint(map))
             ' The hint goes by itself, leaving the map free for the pointer.
             Ui.WaitFor(Function() Hint(map) Is Nothing, 10)
+            ' After the marker's menu is dismissed, the location menu copies the clicked place's info
+            Mouse(map, m.Position, MouseButtons.Right, -16)
+            Ui.Run(Sub() map.popMenuMarker.HidePopup())
+            Mouse(map, New PointLatLng(48.8614, 2.2945), MouseButtons.Right)
+            MenuClick(map.popmenuLocation, "Copy Location Info to Clipboard")
+            Dim place = Ui.Run(Function() map.UmdProject.CurrentMarker.Position)
+            Assert.EndsWith("Position: " & place.ToString, Ui.Run(Function() Clipboard.GetText()))
         Finally
             Close(map)
         End Try

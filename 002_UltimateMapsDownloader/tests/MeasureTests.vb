@@ -36,7 +36,8 @@ Public Class MeasureTests
                 Assert.InRange(total(), 1380000, 1408000)
                 Ui.Run(Sub() dlg.cmbUnits.SelectedIndex = 0)
                 Assert.Equal("Kilometers", LabelText(dlg, "lblTotalUnits"))
-                Assert.InRange(CInt(Text.RegularExpressions.Regex.Replace(LabelText(dlg, "lblTotalValue"), "\D", "")), 1380, 1408)
+                ' Shown with its fraction, not rounded to whole kilometers
+                Assert.Equal(total() / 1000, CDbl(LabelText(dlg, "lblTotalValue")), 3)
                 ' A right click ends the line; a new line adds to the total
                 ClickAt(map, 52.2296756, 21.0122287, MouseButtons.Right)
                 ClickAt(map, 52.5200066, 13.404954)
@@ -44,7 +45,7 @@ Public Class MeasureTests
                 Assert.InRange(total(), 2262000, 2292000)
                 Ui.Run(Sub() dlg.btnClear.PerformClick())
                 Assert.Equal(0.0, total())
-                Assert.Equal("", LabelText(dlg, "lblTotalValue").Trim())
+                Assert.Equal("0", LabelText(dlg, "lblTotalValue"))
                 Ui.Run(Sub() dlg.SimpleButton1.PerformClick())
                 Assert.False(Ui.Run(Function() map.Measure.IsActive))
                 ' Measure again: a new, empty measurement
