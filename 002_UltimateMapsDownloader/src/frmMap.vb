@@ -25,7 +25,7 @@ Public Class frmMap
 
   Private m_DefaultZoom As Integer = 12
   Private m_ToolTipLastLocation As GMapMarker = Nothing
-  Private m_NumberOfTilesDownloading As Boolean = False
+  Private m_TilesDownloading As Boolean = False
 
 #End Region
 
@@ -195,10 +195,10 @@ Public Class frmMap
         Case "Reload"
           ' ServerAndCache is forced only for this reload. The previous access mode is put back
           ' afterwards.
-          Dim tilt As GMap.NET.AccessMode = GMaps.Instance.Mode
+          Dim PreviousMode As GMap.NET.AccessMode = GMaps.Instance.Mode
           GMaps.Instance.Mode = GMap.NET.AccessMode.ServerAndCache
           GMap1.ReloadMap()
-          GMaps.Instance.Mode = tilt
+          GMaps.Instance.Mode = PreviousMode
           SetMapStatus()
 
         Case "Location info"
@@ -324,14 +324,14 @@ Public Class frmMap
             ' step of 4, so indices 0, 4, …, 36 and the last index 39 are queried (11 calls).
             ' Fewer than 5 points round to 0, which would make Mod divide by zero, so the step
             ' falls back to 3.
-            Dim RoutePointsCount As Integer = m_routeRightClick.Points.Count / 10
-            If RoutePointsCount = 0 Then
-              RoutePointsCount = 3
+            Dim RouteStep As Integer = m_routeRightClick.Points.Count / 10
+            If RouteStep = 0 Then
+              RouteStep = 3
             End If
             For step_i = 0 To m_routeRightClick.Points.Count - 1
               ' The first and last points are always included, whatever the step, so both ends of
               ' the route get results.
-              If (step_i = 0) OrElse (step_i Mod RoutePointsCount = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
+              If (step_i = 0) OrElse (step_i Mod RouteStep = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
                 UmdProject.Foursquare_GetNearbyVenues(m_routeRightClick.Points(step_i), "", 20)
               End If
             Next
@@ -342,12 +342,12 @@ Public Class frmMap
             UmdProject.Foursquare_GetNearbyTips(UmdProject.CurrentMarker.Position, 500)
           Else
             Dim step_i As Integer
-            Dim RoutePointsCount As Integer = m_routeRightClick.Points.Count / 10
-            If RoutePointsCount = 0 Then
-              RoutePointsCount = 3
+            Dim RouteStep As Integer = m_routeRightClick.Points.Count / 10
+            If RouteStep = 0 Then
+              RouteStep = 3
             End If
             For step_i = 0 To m_routeRightClick.Points.Count - 1
-              If (step_i = 0) OrElse (step_i Mod RoutePointsCount = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
+              If (step_i = 0) OrElse (step_i Mod RouteStep = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
                 UmdProject.Foursquare_GetNearbyTips(m_routeRightClick.Points(step_i), 30)
               End If
             Next
@@ -546,12 +546,12 @@ Public Class frmMap
           Dim step_i As Integer
           ' Same sampling as the ribbon Foursquare cases: about one point in ten, at least every
           ' third point on short routes, plus both ends.
-          Dim RoutePointsCount As Integer = m_routeRightClick.Points.Count / 10
-          If RoutePointsCount = 0 Then
-            RoutePointsCount = 3
+          Dim RouteStep As Integer = m_routeRightClick.Points.Count / 10
+          If RouteStep = 0 Then
+            RouteStep = 3
           End If
           For step_i = 0 To m_routeRightClick.Points.Count - 1
-            If (step_i = 0) OrElse (step_i Mod RoutePointsCount = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
+            If (step_i = 0) OrElse (step_i Mod RouteStep = 0) OrElse (step_i = m_routeRightClick.Points.Count - 1) Then
               UmdProject.Foursquare_GetNearbyVenues(m_routeRightClick.Points(step_i), e.Item.Tag, 20)
             End If
           Next
@@ -698,15 +698,15 @@ Public Class frmMap
 
   Private Sub GMap1_OnTileLoadStart() Handles GMap1.OnTileLoadStart
     ' The flag makes the busy animation switch only on a change of state, not on every tile event.
-    If m_NumberOfTilesDownloading = False Then
-      m_NumberOfTilesDownloading = True
+    If m_TilesDownloading = False Then
+      m_TilesDownloading = True
       MyAppForms.MainForm.AnimationWorkingStoped = False
     End If
   End Sub
 
   Private Sub GMap1_OnTileLoadComplete() Handles GMap1.OnTileLoadComplete
-    If m_NumberOfTilesDownloading = True Then
-      m_NumberOfTilesDownloading = False
+    If m_TilesDownloading = True Then
+      m_TilesDownloading = False
       MyAppForms.MainForm.AnimationWorkingStoped = True
     End If
   End Sub
@@ -1308,10 +1308,10 @@ Public Class frmMap
           ph.Footer.Content.AddRange(New String() {FooterText1, "", FooterText0})
         End If
       End With
-      Dim _3link As New DevExpress.XtraPrinting.Link(CurrentPrintingSystem)
-      _3link.Landscape = True
-      AddHandler _3link.CreateDetailArea, AddressOf link_CreateDetailArea
-      compositeLink.Links.Add(_3link)
+      Dim link As New DevExpress.XtraPrinting.Link(CurrentPrintingSystem)
+      link.Landscape = True
+      AddHandler link.CreateDetailArea, AddressOf link_CreateDetailArea
+      compositeLink.Links.Add(link)
 
       If (bPrintPreview = True) Then
         compositeLink.ShowPreviewDialog(Me)
@@ -1344,7 +1344,7 @@ Public Class frmMap
         End Try
       End If
       compositeLink.Dispose()
-      _3link.Dispose()
+      link.Dispose()
       CurrentPrintingSystem.Dispose()
     End SyncLock
   End Sub
