@@ -343,7 +343,6 @@ Public Class frmDownloadMap
                         If 2 ^ iCurrentServer And maxservers Then
                             If BackgroundWorker1.CancellationPending Then Exit For
                             m_MapProvider = Helpers.UmdMapType2GmapMapProvider(2 ^ iCurrentServer)
-                            Dim iTotalRowCollection As Integer = 0
                             If Not m_MapProvider.IsInitialized Then
                                 m_MapProvider.OnInitialized()
                             End If
@@ -375,13 +374,13 @@ Public Class frmDownloadMap
             ' handler sets them.
             grpLeftTop.Enabled = True : grpRBot.Enabled = True : grpSave.Enabled = True : flgServers.Enabled = True
             txtMapDescription.Enabled = True : flgZoomLevels.Enabled = True : chkJustCacheTilesForOfflineUse.Enabled = True
-            Dim sTmp As Object = "Finish. Total tiles downloaded {0}/{1}."
+            Dim sTmp As String = "Finish. Total tiles downloaded {0}/{1}."
             ' The {2} placeholder is included only when errors occurred. The extra format argument
             ' is ignored otherwise.
             If m_TotalDownloadErrors > 0 Then
                 sTmp &= " Missing tiles due to downloading error or missing server images for large zoom levels: {2}."
             End If
-            Helpers.ShowInfo(String.Format(CStr(sTmp), m_CurrentTile, m_TotalTiles, m_TotalDownloadErrors), "Ultimate Maps Downloader")
+            Helpers.ShowInfo(String.Format(sTmp, m_CurrentTile, m_TotalTiles, m_TotalDownloadErrors), "Ultimate Maps Downloader")
         Catch ex As Exception
             MyAppContext.HandleException(ex)
         End Try
