@@ -23,7 +23,7 @@ Public Class frmDownloadMap
 
     Dim m_SaveTiles As Boolean = True
     Dim m_SaveMapImage As Boolean = True
-    Dim m_ImageFormat1 As ImageFormat = Imaging.ImageFormat.Jpeg
+    Dim m_ImageFormat As ImageFormat = Imaging.ImageFormat.Jpeg
     Dim m_TotalTiles As Integer = 0
     Dim m_TotalDownloadErrors As Integer = 0
     Dim m_CurrentTile As Integer = 0
@@ -48,8 +48,8 @@ Public Class frmDownloadMap
         Get
             ' The lock is taken on the format object itself, while btnRun_Click replaces that
             ' field before each run.
-            SyncLock m_ImageFormat1
-                Return m_ImageFormat1
+            SyncLock m_ImageFormat
+                Return m_ImageFormat
             End SyncLock
         End Get
     End Property
@@ -58,7 +58,7 @@ Public Class frmDownloadMap
         Get
             ' ImageFormat names map to extensions, for example Png to "png", with Jpeg shortened
             ' to "jpg".
-            Dim sTmp As String = m_ImageFormat1.ToString.ToLower
+            Dim sTmp As String = m_ImageFormat.ToString.ToLower
             If sTmp = "jpeg" Then
                 sTmp = "jpg"
             End If
@@ -200,15 +200,15 @@ Public Class frmDownloadMap
                 ' written.
                 Select Case CInt(ddlImageFormat.EditValue)
                     Case Enums.ImageTypes.bpm
-                        m_ImageFormat1 = Imaging.ImageFormat.Bmp
+                        m_ImageFormat = Imaging.ImageFormat.Bmp
                     Case Enums.ImageTypes.gif
-                        m_ImageFormat1 = Imaging.ImageFormat.Gif
+                        m_ImageFormat = Imaging.ImageFormat.Gif
                     Case Enums.ImageTypes.jpg
-                        m_ImageFormat1 = Imaging.ImageFormat.Jpeg
+                        m_ImageFormat = Imaging.ImageFormat.Jpeg
                     Case Enums.ImageTypes.png
-                        m_ImageFormat1 = Imaging.ImageFormat.Png
+                        m_ImageFormat = Imaging.ImageFormat.Png
                     Case Enums.ImageTypes.tiff
-                        m_ImageFormat1 = Imaging.ImageFormat.Tiff
+                        m_ImageFormat = Imaging.ImageFormat.Tiff
                     Case Else
                         Throw New Exception("Unknown image format")
                 End Select
@@ -530,7 +530,7 @@ Public Class frmDownloadMap
         ' When this is True the run only fills the GMap cache. Tiles are fetched but nothing is
         ' written to disk, and the large tiles, the combined image and the coordinates file are
         ' all skipped.
-        Dim bSaveOnfDisk As Boolean = chkJustCacheTilesForOfflineUse.Checked
+        Dim bJustCacheTiles As Boolean = chkJustCacheTilesForOfflineUse.Checked
         Dim iLargeTileMultiplyer As Integer = 1
         ' This is the number of source tiles per side of one larger tile. At 1 every block is a
         ' single tile, and at 3 a block is 3x3 tiles.
@@ -635,7 +635,7 @@ Public Class frmDownloadMap
 
                             ' In cache-only mode the fetch alone fills the cache. Progress is
                             ' counted and the rest of this cell is skipped.
-                            If bSaveOnfDisk Then
+                            If bJustCacheTiles Then
                                 m_CurrentTile += 1
                                 ' The percentage is a Double that gets rounded to Integer. For
                                 ' example, tile 1 of 3 gives 33.33, which becomes 33.
@@ -735,7 +735,7 @@ Public Class frmDownloadMap
                 Next
 
                 ' The large tile is saved once per block, after all of its cells have been drawn.
-                If Not bSaveOnfDisk And bCreateBigTiles Then
+                If Not bJustCacheTiles And bCreateBigTiles Then
                     If Not bmpMaxSizeImage Is Nothing Then
                         ' The block index is a multiple of the multiplier. With 4 the files are
                         ' named _LargeTile_00x00, 00x04, 04x00, and so on. The file goes into the
@@ -810,7 +810,7 @@ Public Class frmDownloadMap
 
         ' There is one coordinates file per provider and zoom level. Each run replaces the
         ' previous file.
-        If Not bSaveOnfDisk And chkCreateTxtFileWithTileCoordinates.Checked Then
+        If Not bJustCacheTiles And chkCreateTxtFileWithTileCoordinates.Checked Then
             If IO.File.Exists(sTmpImageDir & "\" & "Coordinates_" & MapDescription & "_" & Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G") & "_" & CType(2 ^ (Zoom - 1), Enums.ZoomLevels).ToString("G") & ".txt") Then
                 IO.File.Delete(sTmpImageDir & "\" & "Coordinates_" & MapDescription & "_" & Helpers.GmapMapProvider2UmdMapType(MapType).ToString("G") & "_" & CType(2 ^ (Zoom - 1), Enums.ZoomLevels).ToString("G") & ".txt")
             End If
