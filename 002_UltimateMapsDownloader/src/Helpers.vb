@@ -314,7 +314,7 @@ Public Class Helpers
 
 	Public Shared Function QuickEncrypt(s As String) As String
 		Dim data As New Cryptography.Data
-		Dim symm As New Cryptography.Symmetric(Cryptography.Symmetric.Provider.TrippleDES, True)
+		Dim symm As New Cryptography.Symmetric(Cryptography.Symmetric.Provider.TripleDES, True)
 		symm.Key.Text = "YOUR_ENCRYPTION_KEY"
 		data.Text = s
 		Return symm.Encrypt(data).Hex
@@ -322,7 +322,7 @@ Public Class Helpers
 
 	Public Shared Function QuickDecrypt(s As String) As String
 		Dim data As New Cryptography.Data
-		Dim symm As New Cryptography.Symmetric(Cryptography.Symmetric.Provider.TrippleDES, True)
+		Dim symm As New Cryptography.Symmetric(Cryptography.Symmetric.Provider.TripleDES, True)
 		symm.Key.Text = "YOUR_ENCRYPTION_KEY"
 		data.Hex = s
 		Return symm.Decrypt(data).Text

@@ -42,7 +42,7 @@ Public Class BuildingBlocksTests
         Dim stored As String = symm.Encrypt(plain).Hex
         Assert.NotEqual(plain.Hex, stored)
 
-        Dim sameKey As New Symmetric(Symmetric.Provider.TrippleDES, True)
+        Dim sameKey As New Symmetric(Symmetric.Provider.TripleDES, True)
         sameKey.Key.Text = "first key"
         Assert.Equal("2024-01-31 10:00:00", sameKey.Decrypt(New Data With {.Hex = stored}).Text)
         Assert.Equal("", sameKey.Decrypt(New Data).Text)

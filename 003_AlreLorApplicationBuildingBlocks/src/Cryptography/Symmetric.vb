@@ -7,8 +7,6 @@ Namespace Cryptography
     Public Class Symmetric
         Public Enum Provider
             TripleDES
-            ''' <summary>Same provider as TripleDES (the spelling some callers use).</summary>
-            TrippleDES = TripleDES
         End Enum
 
         Private ReadOnly m_UseDefaultInitializationVector As Boolean
