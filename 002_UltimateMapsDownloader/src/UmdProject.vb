@@ -199,8 +199,7 @@ Public Class UmdProject
                     Dim eMarker = doc.CreateElement("Marker")
                     eMarker.SetAttribute("Lat", m_overlayMarkers.Markers(i1).Position.Lat.ToString(nfi))
                     eMarker.SetAttribute("Lng", m_overlayMarkers.Markers(i1).Position.Lng.ToString(nfi))
-                    eMarker.SetAttribute("Text", CType(m_overlayMarkers.Markers(i1).ToolTipText, String).Replace(vbTab, "&vbTab;"))
-                    eMarker.SetAttribute("Text", CType(m_overlayMarkers.Markers(i1).ToolTipText, String).Replace(vbTab, "&vbTab;"))
+                    eMarker.SetAttribute("Text", m_overlayMarkers.Markers(i1).ToolTipText.Replace(vbTab, "&vbTab;"))
                     eMarker.SetAttribute("TooltipAlwaysVisible", IIf(m_overlayMarkers.Markers(i1).ToolTipMode = MarkerTooltipMode.Always, "True", "False"))
 
                     If TypeOf m_overlayMarkers.Markers(i1) Is UmdMarker Then
@@ -217,10 +216,10 @@ Public Class UmdProject
 
                 For i1 = 0 To m_overlayRoutes.Routes.Count - 1
                     Dim eRoute = doc.CreateElement("Route")
-                    eRoute.SetAttribute("FromLat", CType(m_overlayRoutes.Routes(i1), MapRoute).From.Value.Lat.ToString(nfi))
-                    eRoute.SetAttribute("FromLng", CType(m_overlayRoutes.Routes(i1), MapRoute).From.Value.Lng.ToString(nfi))
-                    eRoute.SetAttribute("ToLat", CType(m_overlayRoutes.Routes(i1), MapRoute).To.Value.Lat.ToString(nfi))
-                    eRoute.SetAttribute("ToLng", CType(m_overlayRoutes.Routes(i1), MapRoute).To.Value.Lng.ToString(nfi))
+                    eRoute.SetAttribute("FromLat", m_overlayRoutes.Routes(i1).From.Value.Lat.ToString(nfi))
+                    eRoute.SetAttribute("FromLng", m_overlayRoutes.Routes(i1).From.Value.Lng.ToString(nfi))
+                    eRoute.SetAttribute("ToLat", m_overlayRoutes.Routes(i1).To.Value.Lat.ToString(nfi))
+                    eRoute.SetAttribute("ToLng", m_overlayRoutes.Routes(i1).To.Value.Lng.ToString(nfi))
                     eRoutes.AppendChild(eRoute)
                 Next
 
