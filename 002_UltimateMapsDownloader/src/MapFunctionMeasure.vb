@@ -265,8 +265,7 @@ Public Class MapFunctionMeasure
             ' Total is finished parts, plus the closed segments of the current part, plus the live
             ' segment to the cursor.
             _measureDialog.TotalDistance = _previousDistance + _currentDistance + currentDistance
-            Dim currentArea As Double = GetArea(_Coordinates)
-            _measureDialog.CurrentArea = currentArea
+            _measureDialog.CurrentArea = GetArea(_Coordinates)
 
             If _Coordinates.Count > 0 Then
                 Dim lastPoints As New List(Of Point)
@@ -332,15 +331,14 @@ Public Class MapFunctionMeasure
             If _Coordinates.Count > 0 AndAlso _measureDialog.MeasureMode = Enums.MeasureMode.Distance Then
                 Dim lastMouseLocation As PointLatLng = _map.FromLocalToLatLng(location.X, location.Y)
                 Dim currentDistance As Double = GetDist(lastMouseLocation)
-                _measureDialog.TotalDistance = CDbl(_previousDistance + _currentDistance + currentDistance)
-                _currentDistance += CDbl(currentDistance)
+                _measureDialog.TotalDistance = _previousDistance + _currentDistance + currentDistance
+                _currentDistance += currentDistance
             End If
 
             _Coordinates.Add(_map.FromLocalToLatLng(location.X, location.Y))
 
             If _areaMode AndAlso _Coordinates.Count >= 3 Then
-                Dim currentArea As Double = GetArea(_Coordinates)
-                _currentArea = currentArea
+                _currentArea = GetArea(_Coordinates)
             End If
 
             _map.Invalidate()
