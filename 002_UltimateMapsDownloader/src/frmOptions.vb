@@ -69,8 +69,7 @@ Public Class frmOptions
     End Sub
 
     Private Function ValidateData() As Boolean
-        Dim result As Boolean = True
-        Return result
+        Return True
     End Function
 
     Private Sub SaveData()
