@@ -104,8 +104,6 @@ Module Main
 				Dim d As Date = Date.Now()
 
 				'Christmas
-				fromDate = Date.Today()
-				toDate = Date.Today()
 				fromDate = New Date(If(d.Month = 1, d.Year - 1, d.Year), 12, 23)
 				toDate = New Date(fromDate.Year + 1, 1, 7)
 				If d >= fromDate AndAlso d <= toDate Then
