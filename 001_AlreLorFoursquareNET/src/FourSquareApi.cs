@@ -1,6 +1,7 @@
 using Hammock;
 using System.Web.Script.Serialization;
 using System.IO;
+using Hammock.Web;
 using AlreLor.FoursquareNET.Schema;
 
 namespace AlreLor.FoursquareNET
@@ -284,7 +285,7 @@ namespace AlreLor.FoursquareNET
             lRequest = new RestRequest
             {
                 Path = "tips/" + tipId + "/marktodo",
-                Method = Hammock.Web.WebMethod.Post
+                Method = WebMethod.Post
             };
 
             lRequest.AddParameter("oauth_token", this.OathToken);
