@@ -293,7 +293,7 @@ Namespace DevExpress.XtraEditors
                 If v Is Nothing OrElse IsDBNull(v) Then
                     Text = ""
                 Else
-                    Text = Limit(Convert.ToDecimal(v)).ToString(CultureInfo.CurrentCulture)
+                    Text = RoundToMask(Convert.ToDecimal(v)).ToString(CultureInfo.CurrentCulture)
                 End If
             End Set
         End Property
@@ -307,7 +307,7 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Private Function Limit(ByVal d As Decimal) As Decimal
+        Private Function RoundToMask(ByVal d As Decimal) As Decimal
             If Properties.Mask.EditMask = "d" Then d = Decimal.Round(d)
             Return d
         End Function

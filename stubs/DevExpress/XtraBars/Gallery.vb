@@ -68,8 +68,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
     ''' <summary>The groups of items a gallery shows and how it shows them.</summary>
     Public Class BaseGallery
-        Private m_UpdateCount As Integer
-
         Public ReadOnly Property Groups As New ChangeCollection(Of GalleryItemGroup)
         ''' <summary>An ImageList whose images items show by ImageIndex.</summary>
         Public Property Images As Object
@@ -85,11 +83,9 @@ Namespace DevExpress.XtraBars.Ribbon
 
         ''' <summary>The panel is built each time the gallery opens, so updates need no batching.</summary>
         Public Sub BeginUpdate()
-            m_UpdateCount += 1
         End Sub
 
         Public Sub EndUpdate()
-            m_UpdateCount = Math.Max(0, m_UpdateCount - 1)
         End Sub
 
         Private Function ImageOf(ByVal item As GalleryItem) As Image
@@ -134,8 +130,7 @@ Namespace DevExpress.XtraBars.Ribbon
                     height += 22
                 End If
                 Dim n As Integer = 0
-                For Each it As GalleryItem In g.Items
-                    Dim item As GalleryItem = it
+                For Each item As GalleryItem In g.Items
                     Dim b As New Button With {.Size = cell, .Margin = New Padding(1), .FlatStyle = FlatStyle.Flat,
                         .TextImageRelation = TextImageRelation.ImageAboveText, .Text = If(ShowItemText, item.Caption, ""), .Tag = item}
                     b.FlatAppearance.BorderSize = 0

@@ -637,8 +637,7 @@ Namespace DevExpress.XtraBars
         Private Sub FillWindows(ByVal items As ToolStripItemCollection)
             Dim form As Form = If(m_Ribbon Is Nothing, Nothing, m_Ribbon.FindForm())
             If form Is Nothing OrElse Not form.IsMdiContainer Then Return
-            For Each child As Form In form.MdiChildren
-                Dim f As Form = child
+            For Each f As Form In form.MdiChildren
                 Dim mi As New ToolStripMenuItem(f.Text) With {.Checked = f Is form.ActiveMdiChild}
                 AddHandler mi.Click, Sub(s, e) f.Activate()
                 items.Add(mi)
