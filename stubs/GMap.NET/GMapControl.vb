@@ -255,7 +255,7 @@ Namespace GMap.NET.WindowsForms
         End Function
 
         Private Function VisibleTiles() As List(Of GPoint)
-            Dim c As GPoint = CenterPixel(), ts As Size = Projection.TileSize
+            Dim c As GPoint = CenterPixel()
             Dim tl As GPoint = Projection.FromPixelToTileXY(New GPoint(c.X - Width \ 2, c.Y - Height \ 2))
             Dim rb As GPoint = Projection.FromPixelToTileXY(New GPoint(c.X - Width \ 2 + Width, c.Y - Height \ 2 + Height))
             Dim max As Long = Projection.GetTileMatrixMaxXY(m_Zoom).X
