@@ -2,7 +2,7 @@
 # Starts the program as a user does: builds if needed, starts stubs/Services, points the program
 # at it and runs the exe with mono (under xvfb-run where there is no display).
 cd "$(dirname "$0")"
-exe=002_UltimateMapsDownloader/src/bin/Debug/net48/UltimateMapsDownloader.exe
+exe=UltimateMapsDownloader/src/bin/Debug/net48/UltimateMapsDownloader.exe
 [ -f "$exe" ] || dotnet build UltimateMapsDownloader.slnx -nologo -v q || exit 1
 export MONO_ENV_OPTIONS=-O=-deadce
 . stubs/Services/run.sh
